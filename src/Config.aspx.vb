@@ -1,0 +1,11 @@
+''' <summary>
+''' Page of menu and config-form controls; its load handler does nothing.
+''' </summary>
+Public Class Config
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+End Class

@@ -1,0 +1,11 @@
+''' <summary>
+''' Page class whose load handler runs no code on any request.
+''' </summary>
+Public Class inicio
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+End Class
