@@ -11,7 +11,7 @@ Partial Public Class Conciliación
     '''Campo generado automáticamente.
     '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
     '''</remarks>
-    Protected WithEvents ctrMnuCmnId As Global.ctrMnuComun
+    Protected WithEvents ctrMnuCmnId As Global.SOLRENOR.ctrMnuComun
 
     '''<summary>
     '''Control ctrSubMnuConcId.
@@ -20,7 +20,7 @@ Partial Public Class Conciliación
     '''Campo generado automáticamente.
     '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
     '''</remarks>
-    Protected WithEvents ctrSubMnuConcId As Global.ctrSubMnu_Concil
+    Protected WithEvents ctrSubMnuConcId As Global.SOLRENOR.ctrSubMnu_Concil
 
     '''<summary>
     '''Control pnl_conc.
@@ -218,5 +218,5 @@ Partial Public Class Conciliación
     '''Campo generado automáticamente.
     '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
     '''</remarks>
-    Protected WithEvents ctrFooterId As Global.ctrFooter
+    Protected WithEvents ctrFooterId As Global.SOLRENOR.ctrFooter
 End Class

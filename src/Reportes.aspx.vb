@@ -43,10 +43,10 @@ Public Class Reportes
 
         Dim strRolUser As String = Session("_Sess_roluser")
         Dim Pos As Integer = 0
-        Dim colNvlesUser As New Collection
-        Dim colRlMnus As New Collection
-        Dim colMnusUser As New Collection
-        Dim colNumMnus As New Collection
+        Dim colNvlesUser As New Microsoft.VisualBasic.Collection
+        Dim colRlMnus As New Microsoft.VisualBasic.Collection
+        Dim colMnusUser As New Microsoft.VisualBasic.Collection
+        Dim colNumMnus As New Microsoft.VisualBasic.Collection
 
         Dim objNumMnu As Object = Nothing
         Dim objRlMnus As Object = Nothing
@@ -96,7 +96,7 @@ Public Class Reportes
         Dim strConsultasel As String
         ' Only airlines flagged NoBSP = 1 are offered.
         strConsultasel = "SELECT Cod_Alf_LA, Desc_LA FROM dbo.Aerolineas_Comision WHERE NoBSP = 1"
-        Dim da As New SqlDataAdapter(strConsultasel, "Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+        Dim da As New SqlDataAdapter(strConsultasel, _str_Conexion)
         Dim dt As New DataTable
         Try
             da.Fill(dt)
@@ -142,8 +142,8 @@ Public Class Reportes
                                          "INNER JOIN dbo.Aerolineas_Comision AS AC ON RB.MarketingAirline = AC.Cod_Alf_LA WHERE Fecha_Emision " &
                                          "BETWEEN @fecDsd AND @fecHst" & strSelectAeo & " GROUP BY AC.Desc_LA"
 
-            Dim da As New SqlDataAdapter(strConsultasel, "Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
-            Dim dt_Totales As New SqlDataAdapter(strTotales, "Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            Dim da As New SqlDataAdapter(strConsultasel, _str_Conexion)
+            Dim dt_Totales As New SqlDataAdapter(strTotales, _str_Conexion)
             ' The dates are sent as text and SQL Server converts them when comparing with
             ' Fecha_Emision, so their format must be one the server can read.
             da.SelectCommand.Parameters.AddWithValue("@fecDsd", txt_rngfec_dsd.Text)
@@ -415,8 +415,8 @@ Public Class Reportes
                 ' Add.
                 document.Open()
 
-                Dim font8 As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 8, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK)
-                Dim fuent7 As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.FontFamily.TIMES_ROMAN, 7, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK)
+                Dim font8 As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 8, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK)
+                Dim fuent7 As iTextSharp.text.Font = New iTextSharp.text.Font(iTextSharp.text.Font.TIMES_ROMAN, 7, iTextSharp.text.Font.NORMAL, iTextSharp.text.BaseColor.BLACK)
 
                 ' Logo Empresa.
                 Dim path_logo As String = Nothing
@@ -445,16 +445,16 @@ Public Class Reportes
                 document.Add(strHead)
                 document.Add(Chunk.NEWLINE)
                 document.Add(New Chunk("NOMBRE DE LA AGENCIA:         AGENCIA EJEMPLO, C.A.", fuent7))
-                document.Add(Chunk.SPACETABBING)
-                document.Add(Chunk.SPACETABBING)
-                document.Add(Chunk.SPACETABBING)
+                document.Add(New Chunk("        "))
+                document.Add(New Chunk("        "))
+                document.Add(New Chunk("        "))
                 document.Add(New Chunk("R.I.F.:         J-00000000-0", fuent7))
                 document.Add(Chunk.NEWLINE)
                 document.Add(New Chunk("CÓDIGO AGENCIA:       00-0 0000 0", fuent7))
-                document.Add(Chunk.SPACETABBING)
-                document.Add(Chunk.SPACETABBING)
-                document.Add(Chunk.SPACETABBING)
-                document.Add(Chunk.SPACETABBING)
+                document.Add(New Chunk("        "))
+                document.Add(New Chunk("        "))
+                document.Add(New Chunk("        "))
+                document.Add(New Chunk("        "))
                 document.Add(New Chunk(strRangoFecha, fuent7))
                 document.Add(Chunk.NEWLINE)
                 document.Add(Chunk.NEWLINE)
