@@ -2,7 +2,7 @@
 ''' Shared constants for the settlement reconciliation screens.
 ''' </summary>
 Public Module Constantes
-    Public Const _str_Conexion As String = "Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=app_user;Password=<password>"
+    Public ReadOnly _str_Conexion As String = ConfigurationManager.ConnectionStrings("Conexion").ConnectionString
 
     Public Const _Cons_str_Ravsa As String = "RUTAS AEREAS DE VENEZUELA RAV, S. A."
     Public Const _Cons_str_Rutaca As String = "RUTAS AEREAS C. A."

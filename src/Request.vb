@@ -15,7 +15,7 @@ Public Class Request
         Try
             cmd.Parameters.AddWithValue("int_Cedula", str_cedula)
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
             cmd.Connection.Open()
             dr = cmd.ExecuteReader()
 
@@ -57,7 +57,7 @@ Public Class Request
         Try
 
             sqlcmd.CommandType = CommandType.StoredProcedure
-            sqlcmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            sqlcmd.Connection = New SqlConnection(_str_Conexion)
             sqlcmd.Connection.Open()
 
             Dim dr As SqlDataReader = sqlcmd.ExecuteReader()
@@ -100,7 +100,7 @@ Public Class Request
         Try
 
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
             cmd.Connection.Open()
 
             dr = cmd.ExecuteReader()
@@ -131,7 +131,7 @@ Public Class Request
 
         Try
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
             cmd.Connection.Open()
 
             dr = cmd.ExecuteReader()
@@ -162,7 +162,7 @@ Public Class Request
         Try
 
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
             cmd.Connection.Open()
 
             dr = cmd.ExecuteReader()
@@ -200,7 +200,7 @@ Public Class Request
 
         Try
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
 
             cmd.Parameters.AddWithValue("str_user", struser)
             cmd.Parameters.AddWithValue("str_nombre", "test")
@@ -234,7 +234,7 @@ Public Class Request
         Try
 
             Sqlcmd1.CommandType = CommandType.StoredProcedure
-            Sqlcmd1.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            Sqlcmd1.Connection = New SqlConnection(_str_Conexion)
             Sqlcmd1.Connection.Open()
 
             dr = Sqlcmd1.ExecuteReader()
@@ -288,7 +288,7 @@ Public Class Request
         Try
 
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
             cmd.Parameters.AddWithValue("str_PeriodoReporte", str_PeriodoReporte)
             cmd.Parameters.AddWithValue("str_Aerolinea", str_Aerolinea)
             cmd.Parameters.AddWithValue("int_Descuento", int_Descuento)
@@ -325,7 +325,7 @@ Public Class Request
         Try
 
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion;User ID=<user>;Password=<password>")
+            cmd.Connection = New SqlConnection(_str_Conexion)
 
             cmd.Parameters.AddWithValue("Nombre_Ejecuta", int_cedula)
             cmd.Parameters.AddWithValue("intTipoRpt", int_tipoRpt)

@@ -13,7 +13,7 @@ Public Class config_users
         Dim sqlConn As New SqlCommand("SOLRENOR_ConsultaUsers")
         Try
             sqlConn.CommandType = CommandType.StoredProcedure
-            sqlConn.Connection = New SqlConnection("Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<db-user>;Password=<db-password>")
+            sqlConn.Connection = New SqlConnection(_str_Conexion)
             sqlConn.Connection.Open()
             ' Shown when the procedure returns no rows.
             GridView1.EmptyDataText = "No hay Registros"

@@ -6,11 +6,11 @@ Imports System.Collections.ObjectModel
 Public Class rpt_invoice
     Inherits System.Web.UI.Page
     Dim objRequest As New Request
-    Public str_rutFileNew As String = "C:\AMEX\RECIBIDOS\"
-    Public str_rutFileBackup As String = "C:\AMEX\BACKUP\"
-    Public str_rutFileProces As String = "C:\AMEX\PROCESADOS\"
-    Public str_rutFileError As String = "C:\AMEX\ERRORES\"
-    Public str_rutFileLog As String = "C:\AMEX\LOG\"
+    Public str_rutFileNew As String = ConfigurationManager.AppSettings("str_rutFileNew")
+    Public str_rutFileBackup As String = ConfigurationManager.AppSettings("str_rutFileBackup")
+    Public str_rutFileProces As String = ConfigurationManager.AppSettings("str_rutFileProces")
+    Public str_rutFileError As String = ConfigurationManager.AppSettings("str_rutFileError")
+    Public str_rutFileLog As String = ConfigurationManager.AppSettings("str_rutFileLog")
     Public Datos_BSP As New Collection
     Public Datos_RptFlyrs As New Collection
     '''''''''''''''''''''''''''''''''''' PAGE LOAD ''''''''''''''''''''''''''
@@ -54,7 +54,7 @@ Public Class rpt_invoice
                 For Each archivo_bsp In files
 
                     partes = Split(archivo_bsp.ToString, "\")
-                    nombre_Archivo = partes(3)
+                    nombre_Archivo = Path.GetFileName(archivo_bsp)
                 Next
 
             End If
@@ -68,7 +68,7 @@ Public Class rpt_invoice
     Public Sub CargarTipoReporte()
         'capturemos en nuestro caso los datos de la base 
         Dim data As String
-        data = "Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<usuario>;Password=<clave>"
+        data = _str_Conexion
         Dim str_sql As String
         str_sql = "select id,str_nombreRpt from dbo.SOLRENOR_RptAmex"
         Dim da As New SqlClient.SqlDataAdapter(str_sql, data)
@@ -98,13 +98,13 @@ Public Class rpt_invoice
 
         Try
 
-            If (Not System.IO.Directory.Exists("C:\AMEX\LOG")) Then
-                System.IO.Directory.CreateDirectory("C:\AMEX\LOG")
+            If (Not System.IO.Directory.Exists(str_rutFileLog)) Then
+                System.IO.Directory.CreateDirectory(str_rutFileLog)
             End If
 
 
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
-            nombreArchivo = "C:\AMEX\LOG\" & "Archivo" & Format(Today.Date, "ddMMyyyy") & ".txt"
+            nombreArchivo = str_rutFileLog & "Archivo" & Format(Today.Date, "ddMMyyyy") & ".txt"
 
             If (System.IO.File.Exists(nombreArchivo)) Then
                 objStream = System.IO.File.Open(nombreArchivo, IO.FileMode.Append)
@@ -263,7 +263,7 @@ Public Class rpt_invoice
         ' Informar la Conexiòn a utilizar.
         Dim objConn As New SqlClient.SqlConnection
 
-        objConn.ConnectionString = "Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<usuario>; password=<clave>"
+        objConn.ConnectionString = _str_Conexion
         '' Se abre la conexiòn
         objConn.Open()
 
@@ -389,7 +389,7 @@ Public Class rpt_invoice
         ' Informar la Conexiòn a utilizar.
         Dim objConn As New SqlClient.SqlConnection
 
-        objConn.ConnectionString = "Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<usuario>; password=<clave>"
+        objConn.ConnectionString = _str_Conexion
         '' Se abre la conexiòn
         objConn.Open()
 
@@ -533,7 +533,7 @@ Public Class rpt_invoice
     Public Function ActualizacionCamposAmex() As Boolean
         Dim str_Actualizacion As String = ""
         str_Actualizacion = "EXEC dbo.AMEX_ActualizarLocalizador EXEC dbo.AMEX_ActualizarFechasKiu EXEC dbo.AMEX_ActualizarCodRazonAerea EXEC dbo.AMEX_ActualizarEmail EXEC dbo.AMEX_ActualizarFechaSabre EXEC dbo.AMEX_ActualizarPropositoViaje EXEC dbo.AMEX_ActualizarSolicitante EXEC dbo.AMEX_ActualizarTarifas EXEC dbo.AMEX_CentroCosto "
-        Dim da As New SqlClient.SqlDataAdapter(str_Actualizacion, "Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<usuario>;Password=<clave>")
+        Dim da As New SqlClient.SqlDataAdapter(str_Actualizacion, _str_Conexion)
         Dim dt As New DataTable
         Try
             da.Fill(dt)
@@ -547,7 +547,7 @@ Public Class rpt_invoice
     Public Function ActualizacionCamposRptFlyrs() As Boolean
         Dim str_Actualizacion As String = ""
         str_Actualizacion = "EXEC dbo.AMEX_ActualizarFechasHoras_LVQFLT EXEC dbo.AMEX_ActualizarLocalizador_LVQFLT "
-        Dim da As New SqlClient.SqlDataAdapter(str_Actualizacion, "Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<usuario>;Password=<clave>")
+        Dim da As New SqlClient.SqlDataAdapter(str_Actualizacion, _str_Conexion)
         Dim dt As New DataTable
         Try
             da.Fill(dt)
@@ -572,7 +572,7 @@ Public Class rpt_invoice
 
         consulta = "SELECT * FROM dbo.LVQINV"
 
-        Dim da As New SqlClient.SqlDataAdapter(consulta, "Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<usuario>;Password=<clave>")
+        Dim da As New SqlClient.SqlDataAdapter(consulta, _str_Conexion)
         Dim dt As New DataTable
 
         Try
@@ -755,7 +755,7 @@ Public Class rpt_invoice
 
         consulta = "SELECT * FROM dbo.LVQFLT"
 
-        Dim da As New SqlClient.SqlDataAdapter(consulta, "Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<usuario>;Password=<clave>")
+        Dim da As New SqlClient.SqlDataAdapter(consulta, _str_Conexion)
         Dim dt As New DataTable
 
         Try
@@ -841,7 +841,7 @@ Public Class rpt_invoice
         Dim consulta As String = ""
         consulta = "DELETE FROM dbo.LVQFLT"
 
-        Dim da As New SqlClient.SqlDataAdapter(consulta, "Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<usuario>;Password=<clave>")
+        Dim da As New SqlClient.SqlDataAdapter(consulta, _str_Conexion)
         Dim dt As New DataTable
 
         Try
@@ -858,7 +858,7 @@ Public Class rpt_invoice
         Dim consulta As String = ""
         consulta = "DELETE FROM dbo.LVQINV"
 
-        Dim da As New SqlClient.SqlDataAdapter(consulta, "Data Source=dbserver.example;Initial Catalog=Conciliacion_QV;User ID=<usuario>;Password=<clave>")
+        Dim da As New SqlClient.SqlDataAdapter(consulta, _str_Conexion)
         Dim dt As New DataTable
 
         Try
