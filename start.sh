@@ -42,7 +42,7 @@ GRANT ALL ON Conciliacion.* TO 'solrenor'@'127.0.0.1';
 GRANT ALL ON Conciliacion.* TO 'solrenor'@'localhost';
 SQL
 for f in db/*.sql; do
-  [ -e "$f" ] && mariadb --socket="$sock" -uroot Conciliacion < "$f"
+  mariadb --socket="$sock" -uroot Conciliacion < "$f"
 done
 
 # The SQL Server stand-in on 127.0.0.1:1433, handing on to MariaDB on 127.0.0.1:3306.

@@ -1,3 +1,5 @@
+Imports System.Diagnostics
+Imports System.IO
 Imports System.Net
 Imports System.Net.Http
 Imports System.Text.RegularExpressions
@@ -109,3 +111,20 @@ Public Class Navegador
     End Function
 
 End Class
+
+''' <summary>Reads the site's MariaDB database directly, to see what a job stored.</summary>
+Public Module BaseDatos
+
+    Public Function Consultar(sql As String) As String
+        Dim raiz = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", ".."))
+        Dim info As New ProcessStartInfo("mariadb", "--socket=" & Path.Combine(raiz, "run", "mysql.sock") & " -uroot -N Conciliacion") With {.RedirectStandardInput = True, .RedirectStandardOutput = True}
+        Using p = Process.Start(info)
+            p.StandardInput.WriteLine(sql)
+            p.StandardInput.Close()
+            Dim salida = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return salida.Trim()
+        End Using
+    End Function
+
+End Module
