@@ -269,12 +269,12 @@ BEGIN
 END //
 
 -- Fecha emisión TKT (A) and Fecha de inicio del viaje (AK) come from Kiu as Excel day numbers:
--- written as dates dd/mm/yyyy.
+-- written as dates yyyy-mm-dd.
 CREATE PROCEDURE AMEX_ActualizarFechasKiu()
 BEGIN
-    UPDATE LVQINV SET `1_FechaEmisionTKT` = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL `1_FechaEmisionTKT` DAY), '%d/%m/%Y')
+    UPDATE LVQINV SET `1_FechaEmisionTKT` = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL `1_FechaEmisionTKT` DAY), '%Y-%m-%d')
         WHERE `1_FechaEmisionTKT` REGEXP '^[1-9][0-9]*$';
-    UPDATE LVQINV SET `37_FechaInicioViaje` = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL `37_FechaInicioViaje` DAY), '%d/%m/%Y')
+    UPDATE LVQINV SET `37_FechaInicioViaje` = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL `37_FechaInicioViaje` DAY), '%Y-%m-%d')
         WHERE `37_FechaInicioViaje` REGEXP '^[1-9][0-9]*$';
 END //
 
@@ -324,15 +324,15 @@ BEGIN
         WHERE `64_CentroCosto` IS NULL OR TRIM(`64_CentroCosto`) = '';
 END //
 
--- FechaEmision, FechaSalida and FechaLlegada come as Excel day numbers: written as dates dd/mm/yyyy;
+-- FechaEmision, FechaSalida and FechaLlegada come as Excel day numbers: written as dates yyyy-mm-dd;
 -- HoraLlegada takes the arrival time that formula holds (HoraSalida plus one hour).
 CREATE PROCEDURE AMEX_ActualizarFechasHoras_LVQFLT()
 BEGIN
-    UPDATE LVQFLT SET FechaEmision = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL FechaEmision DAY), '%d/%m/%Y')
+    UPDATE LVQFLT SET FechaEmision = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL FechaEmision DAY), '%Y-%m-%d')
         WHERE FechaEmision REGEXP '^[1-9][0-9]*$';
-    UPDATE LVQFLT SET FechaSalida = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL FechaSalida DAY), '%d/%m/%Y')
+    UPDATE LVQFLT SET FechaSalida = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL FechaSalida DAY), '%Y-%m-%d')
         WHERE FechaSalida REGEXP '^[1-9][0-9]*$';
-    UPDATE LVQFLT SET FechaLlegada = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL FechaLlegada DAY), '%d/%m/%Y')
+    UPDATE LVQFLT SET FechaLlegada = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL FechaLlegada DAY), '%Y-%m-%d')
         WHERE FechaLlegada REGEXP '^[1-9][0-9]*$';
     UPDATE LVQFLT SET HoraLlegada = formula WHERE formula IS NOT NULL;
 END //

@@ -39,7 +39,9 @@ Public Class Navegador
         For Each c In Campos_(boton, campos, True)
             contenido.Add(New StringContent(c.Value), c.Key)
         Next
-        If datos IsNot Nothing Then contenido.Add(New ByteArrayContent(datos), campoArchivo, nombre) Else contenido.Add(New ByteArrayContent({}), campoArchivo, "")
+        Dim archivo As New ByteArrayContent(If(datos, {}))
+        archivo.Headers.Add("Content-Disposition", "form-data; name=""" & campoArchivo & """; filename=""" & nombre & """")
+        contenido.Add(archivo)
         Respuesta = cliente.PostAsync(Url, contenido).Result
         If Respuesta.Content.Headers.ContentType?.MediaType = "text/html" Then Leer(Respuesta)
         Return Respuesta
