@@ -268,14 +268,16 @@ BEGIN
         `65_Localizador1` = UPPER(REPLACE(COALESCE(NULLIF(`65_Localizador1`, ''), `5_Localizador`), ' ', ''));
 END //
 
+-- An Excel day number as the date it stands for (yyyy-mm-dd); any other value as it is.
+CREATE FUNCTION AMEX_FechaExcel(valor VARCHAR(100)) RETURNS VARCHAR(100) DETERMINISTIC
+    RETURN IF(valor REGEXP '^[1-9][0-9]*$', DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL valor DAY), '%Y-%m-%d'), valor) //
+
 -- Fecha emisión TKT (A) and Fecha de inicio del viaje (AK) come from Kiu as Excel day numbers:
 -- written as dates yyyy-mm-dd.
 CREATE PROCEDURE AMEX_ActualizarFechasKiu()
 BEGIN
-    UPDATE LVQINV SET `1_FechaEmisionTKT` = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL `1_FechaEmisionTKT` DAY), '%Y-%m-%d')
-        WHERE `1_FechaEmisionTKT` REGEXP '^[1-9][0-9]*$';
-    UPDATE LVQINV SET `37_FechaInicioViaje` = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL `37_FechaInicioViaje` DAY), '%Y-%m-%d')
-        WHERE `37_FechaInicioViaje` REGEXP '^[1-9][0-9]*$';
+    UPDATE LVQINV SET `1_FechaEmisionTKT` = AMEX_FechaExcel(`1_FechaEmisionTKT`),
+        `37_FechaInicioViaje` = AMEX_FechaExcel(`37_FechaInicioViaje`);
 END //
 
 -- Código de razón aereo (AE): in capitals, without surrounding spaces.
@@ -328,13 +330,8 @@ END //
 -- HoraLlegada takes the arrival time that formula holds (HoraSalida plus one hour).
 CREATE PROCEDURE AMEX_ActualizarFechasHoras_LVQFLT()
 BEGIN
-    UPDATE LVQFLT SET FechaEmision = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL FechaEmision DAY), '%Y-%m-%d')
-        WHERE FechaEmision REGEXP '^[1-9][0-9]*$';
-    UPDATE LVQFLT SET FechaSalida = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL FechaSalida DAY), '%Y-%m-%d')
-        WHERE FechaSalida REGEXP '^[1-9][0-9]*$';
-    UPDATE LVQFLT SET FechaLlegada = DATE_FORMAT(DATE_ADD('1899-12-30', INTERVAL FechaLlegada DAY), '%Y-%m-%d')
-        WHERE FechaLlegada REGEXP '^[1-9][0-9]*$';
-    UPDATE LVQFLT SET HoraLlegada = formula WHERE formula IS NOT NULL;
+    UPDATE LVQFLT SET FechaEmision = AMEX_FechaExcel(FechaEmision), FechaSalida = AMEX_FechaExcel(FechaSalida),
+        FechaLlegada = AMEX_FechaExcel(FechaLlegada), HoraLlegada = COALESCE(formula, HoraLlegada);
 END //
 
 -- Localizador: the record locator in capitals, without spaces.

@@ -67,8 +67,8 @@ Module Servidor
         Dim nuevo As String
         If funcion = "CONVERT" AndAlso args.Count = 2 AndAlso Regex.IsMatch(args(0), "^NUMERIC\b", RegexOptions.IgnoreCase) Then
             nuevo = "CAST(" & args(1) & " AS DECIMAL" & args(0).Substring(7) & ")"
-        ElseIf funcion = "ROUND" AndAlso args.Count = 3 AndAlso args(2) <> "0" Then
-            nuevo = "TRUNCATE(" & args(0) & ", " & args(1) & ")"
+        ElseIf funcion = "ROUND" AndAlso args.Count = 3 Then
+            nuevo = If(args(2) = "0", "ROUND(", "TRUNCATE(") & args(0) & ", " & args(1) & ")"
         Else
             nuevo = m.Groups(1).Value & "(" & String.Join(", ", args) & ")"
         End If

@@ -24,9 +24,16 @@ Public Module Mensajes
     End Function
 
     Private Function Xdotool(argumentos As String) As String
-        Dim info As New ProcessStartInfo("xdotool", argumentos) With {.RedirectStandardOutput = True, .RedirectStandardError = True}
+        Return Ejecutar("xdotool", argumentos)
+    End Function
+
+    ''' <summary>Runs a program on the server's display, with the given input; gives its output.</summary>
+    Public Function Ejecutar(programa As String, argumentos As String, Optional entrada As String = "") As String
+        Dim info As New ProcessStartInfo(programa, argumentos) With {.RedirectStandardInput = True, .RedirectStandardOutput = True, .RedirectStandardError = True}
         info.Environment("DISPLAY") = ":99"
         Using p = Process.Start(info)
+            p.StandardInput.Write(entrada)
+            p.StandardInput.Close()
             Dim salida = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
             Return salida.Trim()

@@ -1,4 +1,3 @@
-Imports System.Diagnostics
 Imports System.IO
 Imports System.Net
 Imports System.Net.Http
@@ -119,14 +118,7 @@ Public Module BaseDatos
 
     Public Function Consultar(sql As String) As String
         Dim raiz = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", ".."))
-        Dim info As New ProcessStartInfo("mariadb", "--socket=" & Path.Combine(raiz, "run", "mysql.sock") & " -uroot -N Conciliacion") With {.RedirectStandardInput = True, .RedirectStandardOutput = True}
-        Using p = Process.Start(info)
-            p.StandardInput.WriteLine(sql)
-            p.StandardInput.Close()
-            Dim salida = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return salida.Trim()
-        End Using
+        Return Ejecutar("mariadb", "--socket=" & Path.Combine(raiz, "run", "mysql.sock") & " -uroot -N Conciliacion", sql)
     End Function
 
 End Module
