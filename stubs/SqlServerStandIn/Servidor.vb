@@ -421,7 +421,7 @@ Public Class Sesion
                 If nulo Then
                     w.Write(CUShort(&HFFFF))
                 Else
-                    Dim s As String = If(TypeOf v Is Byte(), Convert.ToBase64String(CType(v, Byte())), Convert.ToString(v, Globalization.CultureInfo.InvariantCulture))
+                    Dim s As String = Convert.ToString(v, Globalization.CultureInfo.InvariantCulture)
                     If s.Length > 4000 Then s = s.Substring(0, 4000)
                     w.Write(CUShort(s.Length * 2)) : w.Write(Unicode.GetBytes(s))
                 End If
@@ -430,35 +430,23 @@ Public Class Sesion
 
     ' ---------------------------------------------------------------- types of parameters
 
-    ''' <summary>Reads one TYPE_INFO and its value; gives the value's .NET type in tipo.</summary>
+    ''' <summary>
+    ''' Reads one TYPE_INFO and its value, of the types that SqlClient's AddWithValue sends (strings,
+    ''' integers, booleans, dates, times, decimals, doubles, nulls); gives the value's type in tipo.
+    ''' </summary>
     Private Shared Function LeerValor(r As BinaryReader, ByRef tipo As Type) As Object
         Dim t = r.ReadByte()
         Select Case t
-            Case &H30 : tipo = GetType(Integer) : Return CInt(r.ReadByte())
-            Case &H32 : tipo = GetType(Boolean) : Return r.ReadByte() <> 0
-            Case &H34 : tipo = GetType(Integer) : Return CInt(r.ReadInt16())
-            Case &H38 : tipo = GetType(Integer) : Return r.ReadInt32()
-            Case &H7F : tipo = GetType(Long) : Return r.ReadInt64()
-            Case &H3B : tipo = GetType(Double) : Return CDbl(r.ReadSingle())
-            Case &H3E : tipo = GetType(Double) : Return r.ReadDouble()
-            Case &H3D : tipo = GetType(Date) : Return FechaTds(r.ReadInt32(), r.ReadUInt32())
-            Case &H26, &H68, &H6D, &H6F, &H6E, &H24
+            Case &H26, &H68, &H6D, &H6F
                 r.ReadByte()
                 Dim largo = r.ReadByte()
-                tipo = If(t = &H68, GetType(Boolean), If(t = &H6D OrElse t = &H6E, GetType(Double), If(t = &H6F, GetType(Date), If(t = &H24, GetType(String), GetType(Integer)))))
-                If largo = 8 AndAlso t = &H26 Then tipo = GetType(Long)
+                tipo = If(t = &H68, GetType(Boolean), If(t = &H6D, GetType(Double), If(t = &H6F, GetType(Date), If(largo = 8, GetType(Long), GetType(Integer)))))
                 If largo = 0 Then Return DBNull.Value
                 Dim b = r.ReadBytes(largo)
                 Select Case t
                     Case &H68 : Return b(0) <> 0
                     Case &H6D : Return If(largo = 4, CDbl(BitConverter.ToSingle(b, 0)), BitConverter.ToDouble(b, 0))
-                    Case &H6F
-                        If largo = 4 Then Return New Date(1900, 1, 1).AddDays(BitConverter.ToUInt16(b, 0)).AddMinutes(BitConverter.ToUInt16(b, 2))
-                        Return FechaTds(BitConverter.ToInt32(b, 0), BitConverter.ToUInt32(b, 4))
-                    Case &H6E
-                        If largo = 4 Then Return BitConverter.ToInt32(b, 0) / 10000.0
-                        Return ((CLng(BitConverter.ToInt32(b, 0)) << 32) Or BitConverter.ToUInt32(b, 4)) / 10000.0
-                    Case &H24 : Return New Guid(b).ToString()
+                    Case &H6F : Return FechaTds(BitConverter.ToInt32(b, 0), BitConverter.ToUInt32(b, 4))
                     Case Else
                         Select Case largo
                             Case 1 : Return CInt(b(0))
@@ -478,43 +466,33 @@ Public Class Sesion
                 Dim mag = r.ReadBytes(largo - 1)
                 Dim n = CDec(New BigInteger(mag.Concat(New Byte() {0}).ToArray())) / CDec(Math.Pow(10, escala))
                 Return If(signo = 0, -n, n)
-            Case &H28, &H29, &H2A, &H2B
-                Dim escala = If(t = &H28, 0, CInt(r.ReadByte()))
-                tipo = If(t = &H29, GetType(String), GetType(Date))
+            Case &H29
+                Dim escala = r.ReadByte()
+                tipo = GetType(String)
                 Dim largo = r.ReadByte()
                 If largo = 0 Then Return DBNull.Value
                 Dim b = r.ReadBytes(largo)
-                Dim bytesHora = If(t = &H28, 0, If(escala <= 2, 3, If(escala <= 4, 4, 5)))
                 Dim hora As Long = 0
-                For i = bytesHora - 1 To 0 Step -1
+                For i = largo - 1 To 0 Step -1
                     hora = (hora << 8) Or b(i)
                 Next
-                Dim tiempo = TimeSpan.FromTicks(hora * CLng(Math.Pow(10, 7 - escala)))
-                If t = &H29 Then Return tiempo.ToString("hh\:mm\:ss")
-                Dim dias = b(bytesHora) Or (CInt(b(bytesHora + 1)) << 8) Or (CInt(b(bytesHora + 2)) << 16)
-                Return New Date(1, 1, 1).AddDays(dias).Add(tiempo)
-            Case &HE7, &HA7, &HEF, &HAF, &HA5, &HAD
+                Return TimeSpan.FromTicks(hora * CLng(Math.Pow(10, 7 - escala))).ToString("hh\:mm\:ss")
+            Case &HE7, &HEF
                 Dim maximo = r.ReadUInt16()
-                Dim texto = t = &HE7 OrElse t = &HEF OrElse t = &HA7 OrElse t = &HAF
-                If texto Then r.ReadBytes(5)
-                tipo = If(texto, GetType(String), GetType(Byte()))
-                Dim b As Byte()
-                If maximo = &HFFFF Then
-                    If r.ReadUInt64() = &HFFFFFFFFFFFFFFFFUL Then Return DBNull.Value
-                    Dim partes As New MemoryStream
-                    Do
-                        Dim parte = r.ReadInt32()
-                        If parte = 0 Then Exit Do
-                        partes.Write(r.ReadBytes(parte), 0, parte)
-                    Loop
-                    b = partes.ToArray()
-                Else
+                r.ReadBytes(5)
+                tipo = GetType(String)
+                If maximo <> &HFFFF Then
                     Dim largo = r.ReadUInt16()
-                    If largo = &HFFFF Then Return DBNull.Value
-                    b = r.ReadBytes(largo)
+                    Return If(largo = &HFFFF, DBNull.Value, Unicode.GetString(r.ReadBytes(largo)))
                 End If
-                If Not texto Then Return b
-                Return If(t = &HE7 OrElse t = &HEF, Unicode.GetString(b), Encoding.Latin1.GetString(b))
+                If r.ReadUInt64() = &HFFFFFFFFFFFFFFFFUL Then Return DBNull.Value
+                Dim partes As New MemoryStream
+                Do
+                    Dim parte = r.ReadInt32()
+                    If parte = 0 Then Exit Do
+                    partes.Write(r.ReadBytes(parte), 0, parte)
+                Loop
+                Return Unicode.GetString(partes.ToArray())
             Case Else
                 Throw New NotSupportedException("Tipo TDS no soportado: " & t.ToString("X2"))
         End Select

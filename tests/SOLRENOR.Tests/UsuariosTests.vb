@@ -77,13 +77,16 @@ Public Class UsuariosTests
     End Sub
 
     <Fact>
-    Public Sub Usuario_vacio_da_su_mensaje_y_no_guarda()
+    Public Sub Usuario_clave_o_rol_vacios_dan_su_mensaje_y_no_guardan()
         Dim b As New Navegador
         Dim antes = b.Abrir("config_users.aspx").Length
-        b.Abrir("config_users_insert.aspx")
-        Dim campos As New Dictionary(Of String, String) From {{"txtuser", ""}, {"txtpass", "clave789"}, {"lst_Rol", "3"}}
-        Assert.Equal(1, ConMensajes(Sub() b.Enviar("btnSave", campos, True)))
-        Assert.Contains("<title>SOLRENOR - Nuevo Usuario", b.Html)
+        For Each campos In {New Dictionary(Of String, String) From {{"txtuser", ""}, {"txtpass", "clave789"}, {"lst_Rol", "3"}},
+                            New Dictionary(Of String, String) From {{"txtuser", "sinclave"}, {"txtpass", ""}, {"lst_Rol", "3"}},
+                            New Dictionary(Of String, String) From {{"txtuser", "sinrol"}, {"txtpass", "clave789"}, {"lst_Rol", "0"}}}
+            b.Abrir("config_users_insert.aspx")
+            Assert.Equal(1, ConMensajes(Sub() b.Enviar("btnSave", campos, True)))
+            Assert.Contains("<title>SOLRENOR - Nuevo Usuario", b.Html)
+        Next
         Assert.Equal(antes, b.Abrir("config_users.aspx").Length)
     End Sub
 
