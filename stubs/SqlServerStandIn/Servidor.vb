@@ -287,8 +287,9 @@ Public Class Sesion
                 BVarchar(w, If(p.Nombre.StartsWith("@"), p.Nombre, "@" & p.Nombre))
                 w.Write(CByte(1)) : w.Write(0) : w.Write(CUShort(1))
                 Dim valor = p.Enlace.Value
-                EscribirTipo(w, If(valor Is Nothing OrElse valor Is DBNull.Value, p.Tipo, valor.GetType()), 0)
-                EscribirValor(w, valor, If(valor Is Nothing OrElse valor Is DBNull.Value, p.Tipo, valor.GetType()), 0)
+                Dim tipo = If(valor Is Nothing OrElse valor Is DBNull.Value, p.Tipo, valor.GetType())
+                EscribirTipo(w, tipo, 0)
+                EscribirValor(w, valor, tipo, 0)
             Next
             w.Write(Done(&HFE, If(filas >= 0, &H10, 0), Math.Max(filas, 0)))
         End If
