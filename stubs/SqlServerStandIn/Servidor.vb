@@ -388,44 +388,34 @@ Public Class Sesion
     End Sub
 
     Private Shared Sub EscribirValor(w As BinaryWriter, v As Object, t As Type, escala As Integer)
-        Dim nulo = v Is Nothing OrElse v Is DBNull.Value
-        Select Case Clase(t)
+        Dim tipoTds = Clase(t)
+        If v Is Nothing OrElse v Is DBNull.Value Then
+            If tipoTds = "nvarchar" Then w.Write(CUShort(&HFFFF)) Else w.Write(CByte(0))
+            Return
+        End If
+        Select Case tipoTds
             Case "bit"
-                If nulo Then w.Write(CByte(0)) Else w.Write(CByte(1)) : w.Write(CByte(If(CBool(v), 1, 0)))
+                w.Write(CByte(1)) : w.Write(CByte(If(CBool(v), 1, 0)))
             Case "int"
-                If nulo Then w.Write(CByte(0)) Else w.Write(CByte(4)) : w.Write(Convert.ToInt32(v))
+                w.Write(CByte(4)) : w.Write(Convert.ToInt32(v))
             Case "bigint"
-                If nulo Then w.Write(CByte(0)) Else w.Write(CByte(8)) : w.Write(Convert.ToInt64(v))
+                w.Write(CByte(8)) : w.Write(Convert.ToInt64(v))
             Case "decimal"
-                If nulo Then
-                    w.Write(CByte(0))
-                Else
-                    Dim n = Convert.ToDecimal(v)
-                    Dim entero As BigInteger = New BigInteger(Decimal.Round(Math.Abs(n) * CDec(Math.Pow(10, escala)), 0))
-                    Dim bytes = entero.ToByteArray()
-                    w.Write(CByte(17)) : w.Write(CByte(If(n < 0, 0, 1)))
-                    Dim mag(15) As Byte
-                    Array.Copy(bytes, mag, Math.Min(16, bytes.Length))
-                    w.Write(mag)
-                End If
+                Dim n = Convert.ToDecimal(v)
+                Dim bytes = New BigInteger(Decimal.Round(Math.Abs(n) * CDec(Math.Pow(10, escala)), 0)).ToByteArray()
+                Dim mag(15) As Byte
+                Array.Copy(bytes, mag, Math.Min(16, bytes.Length))
+                w.Write(CByte(17)) : w.Write(CByte(If(n < 0, 0, 1))) : w.Write(mag)
             Case "float"
-                If nulo Then w.Write(CByte(0)) Else w.Write(CByte(8)) : w.Write(Convert.ToDouble(v))
+                w.Write(CByte(8)) : w.Write(Convert.ToDouble(v))
             Case "datetime"
-                If nulo Then
-                    w.Write(CByte(0))
-                Else
-                    Dim f = CDate(v)
-                    w.Write(CByte(8)) : w.Write(CInt((f.Date - New Date(1900, 1, 1)).TotalDays))
-                    w.Write(CUInt(Math.Round(f.TimeOfDay.TotalMilliseconds * 0.3)))
-                End If
+                Dim f = CDate(v)
+                w.Write(CByte(8)) : w.Write(CInt((f.Date - New Date(1900, 1, 1)).TotalDays))
+                w.Write(CUInt(Math.Round(f.TimeOfDay.TotalMilliseconds * 0.3)))
             Case Else
-                If nulo Then
-                    w.Write(CUShort(&HFFFF))
-                Else
-                    Dim s As String = Convert.ToString(v, Globalization.CultureInfo.InvariantCulture)
-                    If s.Length > 4000 Then s = s.Substring(0, 4000)
-                    w.Write(CUShort(s.Length * 2)) : w.Write(Unicode.GetBytes(s))
-                End If
+                Dim s As String = Convert.ToString(v, Globalization.CultureInfo.InvariantCulture)
+                If s.Length > 4000 Then s = s.Substring(0, 4000)
+                w.Write(CUShort(s.Length * 2)) : w.Write(Unicode.GetBytes(s))
         End Select
     End Sub
 
