@@ -55,7 +55,7 @@
             <div id="txt_Dscnto" runat="server">
                 <asp:TextBox ID="txt_MntoDscnto" runat="server"></asp:TextBox>
                 <asp:RegularExpressionValidator ID="RegularExpressionValidator1" runat="server" ControlToValidate="txt_MntoDscnto"
-                    ValidationExpression="^\d+(\.\d{1,2})?$" ErrorMessage="Sólo números" EnableClientScript="false"></asp:RegularExpressionValidator>
+                    ValidationExpression="^\d+(\.\d{1,2})?$" ErrorMessage="Sólo números"></asp:RegularExpressionValidator>
                 <textarea id="txt_obvns" runat="server"></textarea>
                 <asp:Button ID="btn_SaveRpt" runat="server" Text="Guardar" />
             </div>

@@ -21,6 +21,8 @@ Public Class Navegador
 
     Public Sub New()
         cliente = New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer}) With {.BaseAddress = New Uri(Sitio), .Timeout = TimeSpan.FromMinutes(3)}
+        ' As a browser that runs the pages' scripts, so that the validators render their client-side check.
+        cliente.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64) Chrome/120.0")
     End Sub
 
     Public Function Abrir(pagina As String) As String

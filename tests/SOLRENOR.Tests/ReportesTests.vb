@@ -118,6 +118,7 @@ Public Class ReportesTests
         b.Enviar("lnkBtn_Exc")
         b.Enviar("lnkAcepmodal")
         Assert.Contains("id=""txt_MntoDscnto""", b.Html)
+        Assert.Contains("RegularExpressionValidator1.evaluationfunction = ""RegularExpressionValidatorEvaluateIsValid""", b.Html)
         Assert.Contains("disabled=""disabled""", Regex.Match(b.Html, "<input[^>]*id=""txt_rngfec_dsd""[^>]*>").Value)
 
         b.Enviar("btn_SaveRpt", New Dictionary(Of String, String) From {{"txt_MntoDscnto", ""}}, True)
