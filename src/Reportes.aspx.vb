@@ -281,7 +281,6 @@ Public Class Reportes
         ' Data rows start at 16, directly below the header row written at row 15.
         Dim intRowDebt As Integer = 16
         '' Datos de cabecera.
-        Dim strln_aero As String = Session("lineaAerea").ToString()
         Dim ValBool As Boolean = False
         Dim nameFile As String = txt_rngfec_dsd.Text & "_hasta_" & txt_rngfec_hst.Text & ".xls"
         nameFile = nameFile.Replace("/", "")
@@ -298,6 +297,7 @@ Public Class Reportes
             ' llenarGrid refreshes Session("DatosGrid") with the current filters. The rows below
             ' come from that table, not from the grid.
             llenarGrid()
+            Dim strln_aero As String = Session("lineaAerea").ToString()
             dt = Session("DatosGrid")
             NumRows = dt.Rows.Count
             ' Maps the list value to the full name printed in the header. Any other value is

@@ -59,19 +59,21 @@ Public Class ReportesTests
     End Sub
 
     <Fact>
-    Public Sub Excel_descarga_el_libro_con_cabecera_y_filas()
+    Public Sub Excel_descarga_el_libro_con_cabecera_y_filas_de_la_aerolinea_elegida()
         Dim b = AbrirKiu()
         b.Enviar("lnk_View", Fechas("2026-01-01", "2026-01-31"))
-        Dim r = b.Descargar("lnk_Excel", Fechas("2026-01-01", "2026-01-31"))
+        Dim rutaca = Fechas("2026-01-01", "2026-01-31")
+        rutaca("lst_aeo") = "Rutaca"
+        Dim r = b.Descargar("lnk_Excel", rutaca)
         Assert.Equal("application/vnd.openxmlformats-officedocument.spreadsheetml.sheet", r.Content.Headers.ContentType.MediaType)
         Using libro As New XLWorkbook(New MemoryStream(r.Content.ReadAsByteArrayAsync().Result))
             Dim hoja = libro.Worksheet(1)
-            Assert.Equal("FORMATO PARA REALIZAR EL CÁLCULO DE LOS PAGOS A LA LÍNEA AEREA RUTAS AEREAS DE VENEZUELA RAV, S. A.", hoja.Cell("F9").GetString())
+            Assert.Equal("FORMATO PARA REALIZAR EL CÁLCULO DE LOS PAGOS A LA LÍNEA AEREA RUTAS AEREAS C. A.", hoja.Cell("F9").GetString())
             Assert.Equal(New Date(2026, 1, 1), hoja.Cell("H12").GetDateTime())
             Assert.Equal("Total a Depositar", hoja.Cell("I15").GetString())
-            Assert.Equal(2572400000001, hoja.Cell("B16").GetDouble())
-            Assert.Equal(2572400000014, hoja.Cell("B29").GetDouble())
-            Assert.True(hoja.Cell("B30").IsEmpty())
+            Assert.Equal(2572500000001, hoja.Cell("B16").GetDouble())
+            Assert.Equal(2572500000003, hoja.Cell("B18").GetDouble())
+            Assert.True(hoja.Cell("B19").IsEmpty())
         End Using
     End Sub
 
