@@ -332,7 +332,7 @@ Public Class rpt_invoice
         objCmd.Parameters.AddWithValue("@x_FechaSalida", IIf(Datos_RptFlyrs(13) = Nothing, DBNull.Value, NroSalida))
 
         HoraSalida = CDate(Datos_RptFlyrs(14))
-        objCmd.Parameters.AddWithValue("@x_HoraSalida", IIf(HoraSalida = Nothing, DBNull.Value, HoraSalida.ToString("hh:mm")))
+        objCmd.Parameters.AddWithValue("@x_HoraSalida", IIf(HoraSalida = Nothing, DBNull.Value, HoraSalida.ToString("HH:mm")))
 
         If IsNumeric(Datos_RptFlyrs(15)) = False Then
             NumeroLlegada = "0"
@@ -345,10 +345,10 @@ Public Class rpt_invoice
 
 
         HoraFormula = HoraSalida + TimeSpan.Parse("01:00")
-        objCmd.Parameters.AddWithValue("@x_formula", IIf(FechaHoraLlegada = Nothing, DBNull.Value, HoraFormula.ToString("hh:mm")))
+        objCmd.Parameters.AddWithValue("@x_formula", IIf(FechaHoraLlegada = Nothing, DBNull.Value, HoraFormula.ToString("HH:mm")))
         ''''''''''''''''''
 
-        HoraSalida = CDate(HoraSalida.ToString("hh:mm"))
+        HoraSalida = CDate(HoraSalida.ToString("HH:mm"))
         objCmd.Parameters.AddWithValue("@x_HoraLlegada", IIf(HoraFormula = Nothing, DBNull.Value, "01:00"))
 
 
