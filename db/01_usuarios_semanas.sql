@@ -15,7 +15,7 @@ CREATE TABLE SOLRENOR_Usuario (
     str_user VARCHAR(50) NOT NULL,
     str_nombre VARCHAR(100),
     str_correo VARCHAR(100),
-    str_pass VARCHAR(50) NOT NULL,
+    str_pass VARCHAR(100) NOT NULL,
     id_rol INT NOT NULL,
     dt_fecha DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
@@ -67,7 +67,7 @@ BEGIN
 END //
 
 CREATE PROCEDURE SOLRENOR_InsertarUsuario(IN str_user VARCHAR(50), IN str_nombre VARCHAR(100),
-    IN str_correo VARCHAR(100), IN id_rol INT, IN str_pass VARCHAR(50), IN int_cedula INT)
+    IN str_correo VARCHAR(100), IN id_rol INT, IN str_pass VARCHAR(100), IN int_cedula INT)
 BEGIN
     INSERT INTO SOLRENOR_Usuario (str_user, str_nombre, str_correo, id_rol, str_pass, int_cedula)
     VALUES (str_user, str_nombre, str_correo, id_rol, str_pass, int_cedula);
@@ -128,9 +128,10 @@ INSERT INTO SOLRENOR_RolOpcion (id_Rol, str_CodOpcion)
 INSERT INTO SOLRENOR_RolOpcion (id_Rol, str_CodOpcion) VALUES
     (2, 'OPC0101'), (2, 'OPC0201'), (2, 'OPC0701');
 
+-- Claves as sal:hash (PBKDF2-SHA256, 100000 rounds, see Request.HashClave): admin123 and clave456.
 INSERT INTO SOLRENOR_Usuario (int_cedula, str_user, str_nombre, str_correo, str_pass, id_rol) VALUES
-    (12345678, 'admin', 'Administrador del Sistema', 'admin@empresa.example', 'admin123', 1),
-    (87654321, 'analista', 'Analista de Conciliación', 'analista@empresa.example', 'clave456', 2);
+    (12345678, 'admin', 'Administrador del Sistema', 'admin@empresa.example', 'gXJNv2ZxdPOignFkuyp2Iw==:1IZ5pPh+RgYM+1baBZJhrYLWUtcza3rD7GAZ4X14TWE=', 1),
+    (87654321, 'analista', 'Analista de Conciliación', 'analista@empresa.example', '+IePGo7OmWwyF9GYrEGFgQ==:OtYVRShMHQkQ36Q/8mfcU1i9wv+b3pRpZexOPoZVcBo=', 2);
 
 INSERT INTO SOLRENOR_SemanaBSP (Cod_BSP_Semana, Mes, Desde, Hasta, Disponible, Fecha_Pago, Status_File, Status_Year) VALUES
     ('2026-01', 'Enero', '2026-01-01', '2026-01-07', '2026-01-09', '2026-01-15', 1, 1),

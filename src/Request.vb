@@ -35,6 +35,7 @@ Public Class Request
             cmd.Connection.Close()
 
         Catch ex As Exception
+            cmd.Connection.Close()
             listaCollection = Nothing
             objCollection_OpcMnu = Nothing
             objCollection_Nivel = Nothing
@@ -63,7 +64,7 @@ Public Class Request
             Dim dr As SqlDataReader = sqlcmd.ExecuteReader()
             While dr.Read()
 
-                If int_CI = dr.Item("int_cedula") And str_pass = dr.Item("str_pass") Then
+                If int_CI = dr.Item("int_cedula") AndAlso ClaveValida(str_pass, dr.Item("str_pass")) Then
                     str_nameUser = dr.Item("str_user").ToString()
                     Session.Add("_Sess_ceduser", dr.Item("int_cedula").ToString())
                     Session.Add("_Sess_roluser", dr.Item("id_rol").ToString())
@@ -83,6 +84,7 @@ Public Class Request
 
             ' Catch  de error.
         Catch ex As Exception
+            sqlcmd.Connection.Close()
             Return False
 
         End Try
@@ -113,6 +115,7 @@ Public Class Request
             cmd.Connection.Close()
 
         Catch ex As Exception
+            cmd.Connection.Close()
             ListaSemanas = Nothing
             Return ListaSemanas
 
@@ -144,6 +147,7 @@ Public Class Request
             cmd.Connection.Close()
 
         Catch ex As Exception
+            cmd.Connection.Close()
             listaIata = Nothing
             Return listaIata
 
@@ -181,6 +185,7 @@ Public Class Request
             cmd.Connection.Close()
 
         Catch ex As Exception
+            cmd.Connection.Close()
             listaRol = Nothing
             Return listaRol
 
@@ -206,10 +211,11 @@ Public Class Request
             cmd.Parameters.AddWithValue("str_nombre", "test")
             cmd.Parameters.AddWithValue("str_correo", "@empresa.example")
             cmd.Parameters.AddWithValue("id_rol", introl)
-            cmd.Parameters.AddWithValue("str_pass", strpass)
+            cmd.Parameters.AddWithValue("str_pass", HashClave(strpass))
             cmd.Parameters.AddWithValue("int_cedula", int_cedula)
             cmd.Connection.Open()
             cmd.ExecuteNonQuery()
+            cmd.Connection.Close()
 
             ' Catch  de error.
         Catch ex As Exception
@@ -242,7 +248,7 @@ Public Class Request
             ' Barre la Consulta del Store Procedure.
             While dr.Read
 
-                If (str_ced = dr.Item("int_cedula").ToString() And str_pass = dr.Item("str_pass").ToString()) Then
+                If (str_ced = dr.Item("int_cedula").ToString() AndAlso ClaveValida(str_pass, dr.Item("str_pass").ToString())) Then
 
                     'set name user
                     lst_User.Add(dr.Item("int_cedula").ToString())
@@ -269,6 +275,7 @@ Public Class Request
 
             ' Catch  de error.
         Catch ex As Exception
+            Sqlcmd1.Connection.Close()
             lst_User = Nothing
             Return lst_User
 
@@ -294,7 +301,7 @@ Public Class Request
             cmd.Parameters.AddWithValue("int_Descuento", int_Descuento)
             cmd.Parameters.AddWithValue("str_Observaciones", str_Observaciones)
             cmd.Parameters.AddWithValue("str_Usuario", str_Usuario)
-            cmd.Parameters.AddWithValue("bit_Status", False)
+            cmd.Parameters.AddWithValue("bit_Status", bit_Status)
             cmd.Parameters.AddWithValue("fec_ini", fec_ini)
             cmd.Parameters.AddWithValue("fec_fin", fec_fin)
 
@@ -305,6 +312,9 @@ Public Class Request
             cmd.Parameters("@intError").Direction = ParameterDirection.Output
 
             cmd.ExecuteNonQuery()
+
+            IntError = cmd.Parameters("@intError").Value
+            cmd.Connection.Close()
 
         ' Catch  de error.
         Catch ex As Exception
@@ -339,6 +349,7 @@ Public Class Request
             cmd.ExecuteNonQuery()
 
             IntError = cmd.Parameters("@intError").Value
+            cmd.Connection.Close()
 
             ' Catch  de error.
         Catch ex As Exception
@@ -348,6 +359,21 @@ Public Class Request
 
         Return IntError
 
+    End Function
+
+    ' La clave se guarda como sal:hash (PBKDF2-SHA256), nunca en texto plano.
+    Private Shared Function HashClave(ByVal str_pass As String, Optional ByVal sal As Byte() = Nothing) As String
+        If sal Is Nothing Then
+            sal = New Byte(15) {}
+            Security.Cryptography.RandomNumberGenerator.Create().GetBytes(sal)
+        End If
+        Using pbkdf2 As New Security.Cryptography.Rfc2898DeriveBytes(str_pass, sal, 100000, Security.Cryptography.HashAlgorithmName.SHA256)
+            Return Convert.ToBase64String(sal) & ":" & Convert.ToBase64String(pbkdf2.GetBytes(32))
+        End Using
+    End Function
+
+    Private Shared Function ClaveValida(ByVal str_pass As String, ByVal str_guardada As String) As Boolean
+        Return HashClave(str_pass, Convert.FromBase64String(str_guardada.Split(":"c)(0))) = str_guardada
     End Function
 
 End Class
