@@ -10,7 +10,7 @@ run=$root/run
 mkdir -p "$run"
 
 need=""
-for p in mono-complete mono-fastcgi-server4 nginx xvfb xdotool mariadb-server; do
+for p in mono-complete mono-fastcgi-server4 nginx xvfb mariadb-server; do
   dpkg -s "$p" >/dev/null 2>&1 || need="$need $p"
 done
 if [ -n "$need" ]; then
@@ -49,7 +49,7 @@ done
 dotnet "$run/standin/SqlServerStandIn.dll" > "$run/standin.log" 2>&1 &
 echo $! > "$run/standin.pid"
 
-# Display for the site's message boxes (MsgBox, cursor).
+# Display for LogFile's Windows Forms cursor.
 Xvfb :99 -screen 0 1024x768x24 -nolisten tcp > "$run/xvfb.log" 2>&1 &
 echo $! > "$run/xvfb.pid"
 

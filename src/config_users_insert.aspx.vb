@@ -37,23 +37,23 @@ Public Class config_users_insert
             End If
         Else
             ListadoRoles = New ListItem("<-----Seleccione----->", CStr(0))
+            lst_Rol.Items.Add(ListadoRoles)
         End If
     End Sub
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         If txtuser.Text = "" Or txtuser.Text Is Nothing Then
-            MsgBox("Debe ingresar un usuario.", 16)
+            Mensaje("Debe ingresar un usuario.")
             Exit Sub
         End If
         If txtpass.Text = "" Or txtpass.Text Is Nothing Then
-            MsgBox("Debe ingresar una Clave", 16)
+            Mensaje("Debe ingresar una Clave")
             Exit Sub
         End If
         If lst_Rol.SelectedValue = 0 Then
-            MsgBox("Debe ingresar un tipo de Rol", 16)
+            Mensaje("Debe ingresar un tipo de Rol")
             Exit Sub
         End If
         GuardarUsuario()
-        Response.Redirect("")
     End Sub
     ''' <summary>
     ''' Clears the form after both success and failure, so a failed entry must be retyped.
@@ -61,10 +61,10 @@ Public Class config_users_insert
     Sub GuardarUsuario()
         ' Role id is the selected item's value, set from Rol.Id in CargaRol.
         If objRequest.UsuarioInsertar(txtuser.Text, txtpass.Text, CInt(lst_Rol.SelectedValue)) Then
-            MsgBox("Nuevo Usuario insertado", 64)
+            Mensaje("Nuevo Usuario insertado")
             LimpiarDatos()
         Else
-            MsgBox("Hubo un error al insertar el usuario. Contacte al administrador.", 16)
+            Mensaje("Hubo un error al insertar el usuario. Contacte al administrador.")
             LimpiarDatos()
         End If
     End Sub
@@ -75,6 +75,11 @@ Public Class config_users_insert
         ' Clearing first means an empty role list leaves the dropdown with no items.
         lst_Rol.Items.Clear()
         CargaRol()
+    End Sub
+
+    ' El mensaje se muestra en el navegador (alert), no en el servidor.
+    Sub Mensaje(ByVal str_mensaje As String)
+        ClientScript.RegisterStartupScript(Me.GetType(), "mensaje", "alert('" & str_mensaje & "');", True)
     End Sub
 
     Private Sub btnrefresh_Click(sender As Object, e As EventArgs) Handles btnrefresh.Click

@@ -72,20 +72,29 @@ Public Class UsuariosTests
         Dim b As New Navegador
         b.Abrir("config_users_insert.aspx")
         Dim campos As New Dictionary(Of String, String) From {{"txtuser", nombre}, {"txtpass", "clave789"}, {"lst_Rol", "3"}}
-        Assert.Equal(1, ConMensajes(Sub() b.Enviar("btnSave", campos, True)))
+        b.Enviar("btnSave", campos, True)
+        Assert.Contains("alert('Nuevo Usuario insertado');", b.Html)
+        Assert.Contains("<input type=""text"" name=""txtuser"" id=""txtuser"" />", b.Html)
         Assert.Contains("<td>17059400</td><td>" & nombre & "</td>", b.Abrir("config_users.aspx"))
+
+        ' The clave is stored as a salted hash, and signs in.
+        Dim guardada = BaseDatos.Consultar("SELECT str_pass FROM SOLRENOR_Usuario WHERE str_user = '" & nombre & "'")
+        Assert.DoesNotContain("clave789", guardada)
+        b.Ingresar("17059400", "clave789")
+        Assert.EndsWith("/inicio.aspx", b.Url.AbsolutePath)
     End Sub
 
     <Fact>
     Public Sub Usuario_clave_o_rol_vacios_dan_su_mensaje_y_no_guardan()
         Dim b As New Navegador
         Dim antes = b.Abrir("config_users.aspx").Length
-        For Each campos In {New Dictionary(Of String, String) From {{"txtuser", ""}, {"txtpass", "clave789"}, {"lst_Rol", "3"}},
-                            New Dictionary(Of String, String) From {{"txtuser", "sinclave"}, {"txtpass", ""}, {"lst_Rol", "3"}},
-                            New Dictionary(Of String, String) From {{"txtuser", "sinrol"}, {"txtpass", "clave789"}, {"lst_Rol", "0"}}}
+        For Each caso In {({"", "clave789", "3", "Debe ingresar un usuario."}),
+                          ({"sinclave", "", "3", "Debe ingresar una Clave"}),
+                          ({"sinrol", "clave789", "0", "Debe ingresar un tipo de Rol"})}
             b.Abrir("config_users_insert.aspx")
-            Assert.Equal(1, ConMensajes(Sub() b.Enviar("btnSave", campos, True)))
+            b.Enviar("btnSave", New Dictionary(Of String, String) From {{"txtuser", caso(0)}, {"txtpass", caso(1)}, {"lst_Rol", caso(2)}}, True)
             Assert.Contains("<title>SOLRENOR - Nuevo Usuario", b.Html)
+            Assert.Contains("alert('" & caso(3) & "');", b.Html)
         Next
         Assert.Equal(antes, b.Abrir("config_users.aspx").Length)
     End Sub
