@@ -18,8 +18,8 @@
                 </asp:RadioButtonList>
             </asp:Panel>
             <asp:Panel ID="pnl_divfecha" runat="server">
-                <div id="FecWeek" runat="server" style="display:block" enableviewstate="false">
-                    Semana: <asp:DropDownList ID="lst_week" runat="server"></asp:DropDownList>
+                <div id="FecWeek" runat="server" style="display:block" viewstatemode="Disabled">
+                    Semana: <asp:DropDownList ID="lst_week" runat="server" ViewStateMode="Enabled"></asp:DropDownList>
                 </div>
                 <div id="FecRango" runat="server" style="display:none" enableviewstate="false">
                     <asp:Label ID="Lbl_dsdFec" runat="server">Desde:</asp:Label>

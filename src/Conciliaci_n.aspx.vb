@@ -5,11 +5,13 @@ Public Class Conciliación
 
 
     ''' <summary>
-    ''' Runs on every request, postbacks included, so both lists are cleared and refilled before any
-    ''' change or click handler runs.
+    ''' Fills both lists on the first request only; postbacks keep them, and the user's choice, from
+    ''' view state.
     ''' </summary>
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        CargaVariables()
+        If Not IsPostBack Then
+            CargaVariables()
+        End If
     End Sub
 
     Protected Sub rdbtn_conc_fecha_SelectedIndexChanged(sender As Object, e As EventArgs) Handles rdbtn_conc_fecha.SelectedIndexChanged

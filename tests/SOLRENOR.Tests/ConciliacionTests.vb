@@ -12,7 +12,9 @@ Public Class ConciliacionTests
         Assert.Equal({"<-----Seleccione----->", "Caracas - Oficina Principal", "Valencia", "Maracaibo"}, b.Opciones("lst_iata"))
         Assert.Contains("<option value=""95523456"">Valencia</option>", b.Html)
 
-        b.Enviar("rdbtn_conc_fecha_1", New Dictionary(Of String, String) From {{"rdbtn_conc_fecha", "rango"}})
+        b.Enviar("rdbtn_conc_fecha_1", New Dictionary(Of String, String) From {{"rdbtn_conc_fecha", "rango"}, {"lst_week", "2026-02"}, {"lst_iata", "95523456"}})
+        Assert.Contains("<option selected=""selected"" value=""2026-02"">", b.Html)
+        Assert.Contains("<option selected=""selected"" value=""95523456"">", b.Html)
         Assert.Matches("id=""FecWeek""[^>]*display:none", b.Html)
         Assert.Matches("id=""FecRango""[^>]*display:block", b.Html)
 
