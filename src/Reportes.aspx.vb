@@ -122,7 +122,7 @@ Public Class Reportes
     ''' filters in Session for the Excel and PDF exports.
     ''' </summary>
     Public Sub llenarGrid()
-        If txt_rngfec_dsd.Text IsNot Nothing Or txt_rngfec_dsd.Text <> "" Or (txt_rngfec_hst.Text IsNot Nothing Or txt_rngfec_hst.Text <> "") Then
+        If txt_rngfec_dsd.Text <> "" And txt_rngfec_hst.Text <> "" Then
 
             Dim strSelectAeo As String = Nothing
             ' The airline is passed as a parameter rather than concatenated into the SQL text.
@@ -137,7 +137,7 @@ Public Class Reportes
             ' Each total applies a fixed percentage to the summed column, and ROUND(...,2,1)
             ' truncates instead of rounding. Example: SUM(Comision) = 1234.567 gives 1234.567 * 8
             ' / 100 = 98.76536, stored as 98.76. NUMERIC(9,2) holds at most 9999999.99, so a
-            ' larger result raises an error and the Catch leaves both grids unbound.
+            ' larger result raises an error and the Catch tells the user.
             strTotales = "SELECT AC.Desc_LA,SUM(Tarifa) AS Total_Tarifa,SUM(Impuesto) AS Total_Impuesto, CONVERT(NUMERIC(9,2),ROUND((SUM(RB.Comision)*8)/100,2,1)) AS Total_Comision,CONVERT(NUMERIC(9,2),ROUND((SUM(Iva_Comision)*12)/100,2,1)) AS Total_IvaComision, CONVERT(NUMERIC(9,2),ROUND((SUM(Ret_Iva)*75)/100,2,1)) AS Total_RetIva,CONVERT(NUMERIC(9,2),ROUND((SUM(Ret_ISLR)*5)/100,2,1)) AS Total_Retislr, SUM(Total_Deposito) AS Total_sumDeposito FROM View_ReporteAerolineasNoBSP AS RB " &
                                          "INNER JOIN dbo.Aerolineas_Comision AS AC ON RB.MarketingAirline = AC.Cod_Alf_LA WHERE Fecha_Emision " &
                                          "BETWEEN @fecDsd AND @fecHst" & strSelectAeo & " GROUP BY AC.Desc_LA"
@@ -165,7 +165,8 @@ Public Class Reportes
                 GrdVw_AeoNoBsp.DataBind()
                 GrdVw_Totales.DataBind()
             Catch ex As Exception
-
+                pnl_infoError.Visible = True
+                lbl_errorId.Text = "Hubo un Error al Generar los datos del Reporte. Contacte al Departamento de Sistemas."
             End Try
             ' These session values are written even when the queries failed. dt may then be empty,
             ' so the exports that read DatosGrid produce headers with no rows.
@@ -174,7 +175,8 @@ Public Class Reportes
             Session("dsdfec") = txt_rngfec_dsd.Text
             Session("hstfec") = txt_rngfec_hst.Text
         Else
-            MsgBox("Debe llenar los filtros para generar los datos.")
+            pnl_infoError.Visible = True
+            lbl_errorId.Text = "Debe llenar los filtros para generar los datos."
         End If
 
     End Sub
@@ -193,6 +195,7 @@ Public Class Reportes
 
     Protected Sub GrdVw_AeoNoBsp_PageIndexChanging(sender As Object, e As GridViewPageEventArgs)
         GrdVw_AeoNoBsp.PageIndex = e.NewPageIndex
+        llenarGrid()
     End Sub
 
     ''' <summary>
@@ -225,7 +228,7 @@ Public Class Reportes
 
     ''' <summary>
     ''' Handler for the pager drop-down. An out-of-range or non-numeric choice keeps the current
-    ''' PageIndex. The grid is rebound in every case, which re-runs both queries.
+    ''' PageIndex. The grid is rebound whenever both dates are filled, which re-runs both queries.
     ''' </summary>
     Protected Sub GoPage(sender As Object, e As EventArgs)
         Dim dropDownList As DropDownList = DirectCast(sender, DropDownList)
@@ -289,7 +292,7 @@ Public Class Reportes
         If txt_rngfec_dsd.Text Is Nothing Or txt_rngfec_dsd.Text = "" Or txt_rngfec_hst.Text Is Nothing Or txt_rngfec_hst.Text = "" Then
             pnl_infoError.Visible = True
             lbl_errorId.Text = "Debe Llenar los filtros para Generar la vista!"
-        ElseIf txt_rngfec_dsd.Text > txt_rngfec_hst.Text Then
+        ElseIf IsDate(txt_rngfec_dsd.Text) AndAlso IsDate(txt_rngfec_hst.Text) AndAlso CDate(txt_rngfec_dsd.Text) > CDate(txt_rngfec_hst.Text) Then
             pnl_infoError.Visible = True
             lbl_errorId.Text = "La Fecha inicial no puede ser Mayor a la Fecha Final!"
         Else
@@ -379,7 +382,7 @@ Public Class Reportes
         If txt_rngfec_dsd.Text Is Nothing Or txt_rngfec_dsd.Text = "" Or txt_rngfec_hst.Text Is Nothing Or txt_rngfec_hst.Text = "" Then
             pnl_infoError.Visible = True
             lbl_errorId.Text = "Debe Llenar los filtros para Generar el Reporte!"
-        ElseIf txt_rngfec_dsd.Text > txt_rngfec_hst.Text Then
+        ElseIf IsDate(txt_rngfec_dsd.Text) AndAlso IsDate(txt_rngfec_hst.Text) AndAlso CDate(txt_rngfec_dsd.Text) > CDate(txt_rngfec_hst.Text) Then
             pnl_infoError.Visible = True
             lbl_errorId.Text = "La Fecha inicial no puede ser Mayor a la Fecha Final!"
         Else
@@ -563,7 +566,7 @@ Public Class Reportes
         If txt_rngfec_dsd.Text Is Nothing Or txt_rngfec_dsd.Text = "" Or txt_rngfec_hst.Text Is Nothing Or txt_rngfec_hst.Text = "" Then
             pnl_infoError.Visible = True
             lbl_errorId.Text = "Debe Llenar los filtros para Generar el Reporte!"
-        ElseIf txt_rngfec_dsd.Text > txt_rngfec_hst.Text Then
+        ElseIf IsDate(txt_rngfec_dsd.Text) AndAlso IsDate(txt_rngfec_hst.Text) AndAlso CDate(txt_rngfec_dsd.Text) > CDate(txt_rngfec_hst.Text) Then
             pnl_infoError.Visible = True
             lbl_errorId.Text = "La Fecha inicial no puede ser Mayor a la Fecha Final!"
         Else
@@ -624,6 +627,7 @@ Public Class Reportes
         Dim Mnsaj As Integer = 0
         Try
             Mnsaj = objRequest.InsertarRptNoBSP(strfecPrdo, strAerolinea, intDscnto, strObvns, strUser, 0, fesDsd, fecHst)
+            If Mnsaj <> 0 Then Throw New Exception("intError = " & Mnsaj)
         Catch ex As Exception
             pnl_infoError.Visible = False
             lbl_errorId.Text = Nothing
@@ -633,6 +637,7 @@ Public Class Reportes
             lnkAcepmodal.Visible = False
             lnkCanclModal.Visible = False
             lnkokmodal.Visible = True
+            Exit Sub
         End Try
         pnl_infoError.Visible = False
         lbl_errorId.Text = Nothing
@@ -671,7 +676,7 @@ Public Class Reportes
                 Case "ALBATROS"
                     IataID = "G2"
             End Select
-            InsertarRptNoBSP(RngFech, IataID, txt_MntoDscnto.Text, txt_obvns.Value.ToString(), "testuser", txt_rngfec_dsd.Text, txt_rngfec_hst.Text)
+            InsertarRptNoBSP(RngFech, IataID, txt_MntoDscnto.Text, txt_obvns.Value.ToString(), Session("Ses_NameUser"), txt_rngfec_dsd.Text, txt_rngfec_hst.Text)
         End If
 
     End Sub
@@ -732,6 +737,8 @@ Public Class Reportes
     ''' Clears the body and headers already buffered so the client receives only the PDF bytes.
     ''' </summary>
     Private Sub ShowPdf(ByVal strS As Byte())
+        ' GenerarPdf gives Nothing after showing its error dialog: the page shows it.
+        If strS Is Nothing Then Exit Sub
         '' clear all content output in Buffer.'
         Response.ClearContent()
         ''Clear all headers output in Buffer.'
@@ -739,7 +746,7 @@ Public Class Reportes
 
         'Add HTTP header to output stream'
         Response.ContentType = "application/pdf"
-        Response.AddHeader("Content-Disposition", "attachment; filename=" & Date.Now)
+        Response.AddHeader("Content-Disposition", "attachment; filename=""" & Date.Now.ToString("yyyyMMdd_HHmmss") & ".pdf""")
         ' Write binary output stream to browser Ity FileName.'
         Response.BinaryWrite(strS)
         Response.End()

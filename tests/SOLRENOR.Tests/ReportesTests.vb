@@ -56,6 +56,15 @@ Public Class ReportesTests
         Assert.Equal("Debe Llenar los filtros para Generar el Reporte!", b.Texto("lbl_errorId"))
         b.Enviar("lnk_View", Fechas("2026-01-06", "2026-01-05"))
         Assert.Equal("La Fecha inicial no puede ser Mayor a la Fecha Final!", b.Texto("lbl_errorId"))
+
+        ' Dates are compared as dates, not as text.
+        b.Enviar("lnk_View", Fechas("2026-1-5", "2026-1-15"))
+        Assert.Null(b.Texto("lbl_errorId"))
+        Assert.Equal("2572400000004", Filas(b, "GrdVw_AeoNoBsp")(0)(2))
+
+        ' The pager refuses empty dates instead of querying with them.
+        b.Enviar("GrdVw_AeoNoBsp$ctl13$paginasDropDownList", New Dictionary(Of String, String) From {{"GrdVw_AeoNoBsp$ctl13$paginasDropDownList", "2"}, {"txt_rngfec_dsd", ""}, {"txt_rngfec_hst", ""}})
+        Assert.Equal("Debe llenar los filtros para generar los datos.", b.Texto("lbl_errorId"))
     End Sub
 
     <Fact>
@@ -125,10 +134,15 @@ Public Class ReportesTests
 
         b.Enviar("btn_SaveRpt", New Dictionary(Of String, String) From {{"txt_MntoDscnto", ""}}, True)
         Assert.Equal("Debe Llenar los filtros para Generar el Reporte!", b.Texto("lbl_errorId"))
+        ' A save that the database refuses (observations over 500 characters) says so.
+        Dim guardados = BaseDatos.Consultar("SELECT COUNT(*) FROM SOLRENOR_RptNoBSP_Totales")
+        b.Enviar("btn_SaveRpt", New Dictionary(Of String, String) From {{"txt_MntoDscnto", "15.50"}, {"txt_obvns", New String("x"c, 501)}}, True)
+        Assert.Equal("ERROR - Insertando Datos Del Reporte", b.Texto("lbl_headmdal"))
+        Assert.Equal(guardados, BaseDatos.Consultar("SELECT COUNT(*) FROM SOLRENOR_RptNoBSP_Totales"))
         b.Enviar("btn_SaveRpt", New Dictionary(Of String, String) From {{"txt_MntoDscnto", "15.50"}, {"txt_obvns", "Descuento de enero"}}, True)
         Assert.Equal("Se Genero el Reporte Correctamente.", b.Texto("lbl_Enum"))
-        Assert.Equal("2026-01-01 - 2026-01-15" & vbTab & "AW" & vbTab & "15.50" & vbTab & "Descuento de enero" & vbTab & "2026-01-01 00:00:00" & vbTab & "2026-01-15 00:00:00",
-                     BaseDatos.Consultar("SELECT str_PeriodoReporte, str_Aerolinea, int_Descuento, str_Observaciones, fec_ini, fec_fin FROM SOLRENOR_RptNoBSP_Totales ORDER BY id DESC LIMIT 1"))
+        Assert.Equal("2026-01-01 - 2026-01-15" & vbTab & "AW" & vbTab & "15.50" & vbTab & "Descuento de enero" & vbTab & "admin" & vbTab & "2026-01-01 00:00:00" & vbTab & "2026-01-15 00:00:00",
+                     BaseDatos.Consultar("SELECT str_PeriodoReporte, str_Aerolinea, int_Descuento, str_Observaciones, str_Usuario, fec_ini, fec_fin FROM SOLRENOR_RptNoBSP_Totales ORDER BY id DESC LIMIT 1"))
         b.Enviar("lnkokmodal")
         Assert.EndsWith("/Reportes.aspx", b.Url.AbsolutePath)
         Assert.Null(b.Texto("lbl_Enum"))
