@@ -130,12 +130,13 @@ Public Class rpt_invoice
     ''''''''''''''''''''''''''''''''' Cargando Informaciòn al Servidor '''''''''''''''''''''''''''''''
     Private Sub btn_rptguardarID_Click(sender As Object, e As EventArgs) Handles btn_rptguardarID.Click
         Dim str_tipoReporte As String = Nothing
-        str_tipoReporte = lst_tipoRptId.SelectedItem.ToString()
+        str_tipoReporte = lst_tipoRptId.SelectedItem?.ToString()
         '''' File Up Load
         If FileUp_RptInvcId.HasFile Then
             Try
                 FileUp_RptInvcId.PostedFile.SaveAs(str_rutFileNew + FileUp_RptInvcId.FileName)
                 If str_tipoReporte = "Reporte Invoice" Then
+                    BorrarDatosInvoice()
                     Leer_Detalles(str_rutFileNew + FileUp_RptInvcId.FileName)
                 ElseIf str_tipoReporte = "Reporte Flyers" Then
                     BorrarDatosFlyrs()
@@ -264,8 +265,6 @@ Public Class rpt_invoice
         Dim objConn As New SqlClient.SqlConnection
 
         objConn.ConnectionString = _str_Conexion
-        '' Se abre la conexiòn
-        objConn.Open()
 
         ' Informamos el SP que se utilizarà para insertar los datos del reporte
         Dim objCmd As New SqlClient.SqlCommand("AMEX_InsertarReporteExcel_LVQFLT", objConn)
@@ -368,11 +367,14 @@ Public Class rpt_invoice
 
 
         Try
+            '' Se abre la conexiòn
+            objConn.Open()
             objCmd.ExecuteNonQuery()
         Catch ex As Exception
             objConn.Dispose()
             objCmd.Dispose()
             objConn.Close()
+            Throw
         Finally
             objConn.Dispose()
             objCmd.Dispose()
@@ -515,6 +517,7 @@ Public Class rpt_invoice
             objCmd.Dispose()
 
             objConn.Close()
+            Throw
 
         Finally
             objConn.Dispose()
@@ -829,6 +832,7 @@ Public Class rpt_invoice
 
                 MyMemoryStream.WriteTo(Response.OutputStream)
             End Using
+            BorrarDatosFlyrs()
             Response.End()
         Catch ex As Exception
             pnl_dialogoID.Visible = True

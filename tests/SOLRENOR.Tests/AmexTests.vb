@@ -43,11 +43,17 @@ Public Class AmexTests
         Return fila
     End Function
 
+    Private Shared Function FilaFlyers(localizador As String, pasajero As String) As Object()
+        Return {46027, 9002, Nothing, 0, 1, "CCS", "MIA", "AA", 2572400000009, "AA1234", Nothing, "Y",
+                46063, New DateTime(1899, 12, 30, 14, 30, 0), 46063, New DateTime(2026, 2, 10, 18, 45, 0), Nothing,
+                95512345, "I", Nothing, localizador, pasajero}
+    End Function
+
     <Fact>
     Public Sub Invoice_cargado_devuelve_Reporte_Invoice_actualizado_y_vacia_la_tabla()
         Dim b = Abrir()
         Assert.Equal({"Reporte Invoice", "Reporte Flyers"}, b.Opciones("lst_tipoRptId"))
-        Dim antes = CInt(BaseDatos.Consultar("SELECT COUNT(*) FROM AMEX_RptMensuales WHERE int_TipoRpt = 1"))
+        Dim antes = CInt(BaseDatos.Consultar("SELECT COUNT(*) FROM AMEX_RptMensuales WHERE int_TipoRpt = 1 AND Nombre_Ejecuta = '12345678' AND int_Registros = 2"))
         Dim r = b.EnviarArchivo("btn_rptguardarID", "FileUp_RptInvcId", "Invoice.xlsx",
                                 Libro(FilaInvoice("PEREZ/JUAN", " abc123 "), FilaInvoice("GOMEZ/ANA", "XYZ789")),
                                 New Dictionary(Of String, String) From {{"lst_tipoRptId", "Reporte Invoice"}})
@@ -77,9 +83,7 @@ Public Class AmexTests
     <Fact>
     Public Sub Flyers_cargado_devuelve_Reporte_Flyers()
         Dim b = Abrir()
-        Dim fila As Object() = {46027, 9002, Nothing, 0, 1, "CCS", "MIA", "AA", 2572400000009, "AA1234", Nothing, "Y",
-                                46063, New DateTime(1899, 12, 30, 14, 30, 0), 46063, New DateTime(2026, 2, 10, 18, 45, 0), Nothing,
-                                95512345, "I", Nothing, " qwe456 ", "PEREZ/JUAN"}
+        Dim fila = FilaFlyers(" qwe456 ", "PEREZ/JUAN")
         Dim r = b.EnviarArchivo("btn_rptguardarID", "FileUp_RptInvcId", "Flyers.xlsx", Libro(fila),
                                 New Dictionary(Of String, String) From {{"lst_tipoRptId", "Reporte Flyers"}})
         Assert.Equal("Reporte_Flyers.xlsx", r.Content.Headers.ContentDisposition.FileName)
@@ -102,6 +106,30 @@ Public Class AmexTests
                                     New Dictionary(Of String, String) From {{"lst_tipoRptId", "Reporte Flyers"}}))
         Assert.Equal("NUE777", hoja.Cell("U2").GetString())
         Assert.True(hoja.Cell("A3").IsEmpty())
+    End Sub
+
+    <Fact>
+    Public Sub Una_fila_rechazada_detiene_la_carga_con_su_dialogo()
+        Dim largo = New String("X"c, 120)
+        Dim b = Abrir()
+        Dim r = b.EnviarArchivo("btn_rptguardarID", "FileUp_RptInvcId", "InvoiceLargo.xlsx",
+                                Libro(FilaInvoice("PEREZ/JUAN", "AAA111"), FilaInvoice(largo, "BBB222")),
+                                New Dictionary(Of String, String) From {{"lst_tipoRptId", "Reporte Invoice"}})
+        Assert.Equal("text/html", r.Content.Headers.ContentType.MediaType)
+        Assert.StartsWith("Error - ", b.Texto("lbl_contentmodalID"))
+
+        ' The next Invoice holds only its own rows, not those of the stopped one.
+        b.Abrir("rpt_invoice.aspx")
+        Dim hoja = Leer(b.EnviarArchivo("btn_rptguardarID", "FileUp_RptInvcId", "Invoice3.xlsx", Libro(FilaInvoice("GOMEZ/ANA", "CCC333")),
+                                        New Dictionary(Of String, String) From {{"lst_tipoRptId", "Reporte Invoice"}}))
+        Assert.Equal("GOMEZ/ANA", hoja.Cell("L2").GetString())
+        Assert.True(hoja.Cell("A3").IsEmpty())
+
+        b.Abrir("rpt_invoice.aspx")
+        r = b.EnviarArchivo("btn_rptguardarID", "FileUp_RptInvcId", "FlyersLargo.xlsx", Libro(FilaFlyers("qwe456", largo)),
+                            New Dictionary(Of String, String) From {{"lst_tipoRptId", "Reporte Flyers"}})
+        Assert.Equal("text/html", r.Content.Headers.ContentType.MediaType)
+        Assert.StartsWith("Error - ", b.Texto("lbl_contentmodalID"))
     End Sub
 
     <Fact>
