@@ -209,7 +209,8 @@ Public Class test
         Dim fPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
         ' The file goes to the desktop of the account the server process runs under, not the
         ' browsing user's machine. Example: desktop path + "\" + "HelloWorld2.xlsx".
-        Dim fPackage As System.IO.Packaging.Package = System.IO.Packaging.Package.Open((Convert.ToString(fPath) + Convert.ToString("\")) & fileName, FileMode.Create, FileAccess.ReadWrite)
+        strdir = (Convert.ToString(fPath) + Convert.ToString("\")) & fileName
+        Dim fPackage As System.IO.Packaging.Package = System.IO.Packaging.Package.Open(strdir, FileMode.Create, FileAccess.ReadWrite)
         Return fPackage
     End Function
 
