@@ -12,8 +12,8 @@ Public Module Constantes
     ''' Each two-letter alias pairs with the airline name constant in the same order above.
     ''' </summary>
     Public Const _Cons_Alias_Ravsa As String = "AW"
-    Public Const _Const_Alias_Rutaca As String = "SR"
-    Public Const _Const_Alias_Aeropostal As String = "VH"
+    Public Const _Cons_Alias_Rutaca As String = "SR"
+    Public Const _Cons_Alias_Aeropostal As String = "VH"
 
     Public Const _Cons_str_GenRpt As String = "Generación de Reporte"
     Public Const _Cons_str_Confirm As String = "Esta segur@ de generar el reporte?"

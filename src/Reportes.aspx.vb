@@ -41,7 +41,7 @@ Public Class Reportes
     ''' </summary>
     Public Sub PermisosMnu()
 
-        Dim strRolUser As String = Session("_Sess_roluser")
+        Dim strRolUser As String = Session(_Sess_roluser)
         Dim Pos As Integer = 0
         Dim colNvlesUser As New Microsoft.VisualBasic.Collection
         Dim colRlMnus As New Microsoft.VisualBasic.Collection
@@ -54,7 +54,7 @@ Public Class Reportes
 
         ' Session returns Object, so this relies on implicit conversion. A missing entry becomes
         ' 0, and non-numeric text throws InvalidCastException.
-        Pos = Session("_Sess_ceduser")
+        Pos = Session(_Sess_ceduser)
         ' Only colNumMnus is read afterwards, and the loop expects this call to have put menu
         ' codes into it.
         colNvlesUser = objRequest.ListarNivelesxUsuario(Pos, colRlMnus, colMnusUser, colNumMnus)
@@ -188,8 +188,8 @@ Public Class Reportes
             pnl_infoError.Visible = False
             lbl_errorId.Text = Nothing
             dialogOverlay.Visible = True
-            lbl_headmdal.Text = "Generación de Reporte"
-            lbl_Enum.Text = "Esta segur@ de generar el reporte?"
+            lbl_headmdal.Text = _Cons_str_GenRpt
+            lbl_Enum.Text = _Cons_str_Confirm
         End If
     End Sub
 
@@ -307,11 +307,11 @@ Public Class Reportes
             ' printed unchanged.
             Select Case strln_aero
                 Case "RAVSA"
-                    strln_aero = "RUTAS AEREAS DE VENEZUELA RAV, S. A."
+                    strln_aero = _Cons_str_Ravsa
                 Case "Rutaca"
-                    strln_aero = "RUTAS AEREAS C. A."
+                    strln_aero = _Cons_str_Rutaca
                 Case "Aeropostal"
-                    strln_aero = "AEROPOSTAL ALAS DE VENEZUELA, C.A."
+                    strln_aero = _Cons_str_Aeropostal
             End Select
             ' Fin datos de cabecera.
             Try
@@ -427,13 +427,13 @@ Public Class Reportes
                 Select Case strln_aero
                     Case "RAVSA"
                         path_logo = "logo_ravsa.png"
-                        strln_aero = "RUTAS AEREAS DE VENEZUELA RAV, S. A."
+                        strln_aero = _Cons_str_Ravsa
                     Case "Rutaca"
                         path_logo = "logo_rutaca.png"
-                        strln_aero = "RUTAS AEREAS C. A."
+                        strln_aero = _Cons_str_Rutaca
                     Case "Aeropostal"
                         path_logo = "logo_aeropostal.png"
-                        strln_aero = "AEROPOSTAL ALAS DE VENEZUELA, C.A."
+                        strln_aero = _Cons_str_Aeropostal
                 End Select
                 If path_logo IsNot Nothing Then
                 End If
@@ -668,9 +668,9 @@ Public Class Reportes
             ' Values not listed leave IataID as Nothing.
             Select Case (lst_aeo.SelectedValue.ToString())
                 Case "RAVSA"
-                    IataID = "AW"
+                    IataID = _Cons_Alias_Ravsa
                 Case "Aeropostal"
-                    IataID = "VH"
+                    IataID = _Cons_Alias_Aeropostal
                 Case "Rutaca"
                     IataID = "5R"
                 Case "ALBATROS"

@@ -66,8 +66,8 @@ Public Class Request
 
                 If int_CI = dr.Item("int_cedula") AndAlso ClaveValida(str_pass, dr.Item("str_pass")) Then
                     str_nameUser = dr.Item("str_user").ToString()
-                    Session.Add("_Sess_ceduser", dr.Item("int_cedula").ToString())
-                    Session.Add("_Sess_roluser", dr.Item("id_rol").ToString())
+                    Session.Add(_Sess_ceduser, dr.Item("int_cedula").ToString())
+                    Session.Add(_Sess_roluser, dr.Item("id_rol").ToString())
                     resultbind = True
                 End If
             End While

@@ -15,7 +15,7 @@ Public Class ctrMnuComun
     ''' </summary>
     Public Sub PermisosMnu()
 
-        Dim _var_role As String = CStr(Session("_Sess_roluser"))
+        Dim _var_role As String = CStr(Session(_Sess_roluser))
         Dim _uid As Integer = 0
         Dim NVarDs As New Collection
         Dim _col_Niveles As New Collection
@@ -27,7 +27,7 @@ Public Class ctrMnuComun
         Dim MDS As Object = Nothing
 
         ' A missing session value converts to 0, so the lookup runs for user 0.
-        _uid = CInt(Session("_Sess_ceduser"))
+        _uid = CInt(Session(_Sess_ceduser))
         NVarDs = objRequest.ListarNivelesxUsuario(_uid, _col_Niveles, _col_Modulos, _col_Permisos)
 
         ' Codes must match exactly; duplicate codes are harmless and unknown codes are ignored.

@@ -177,7 +177,7 @@ Public Class rpt_invoice
         columna = 0
         Dim int_Usurio As Integer = 0
 
-        int_Usurio = Session("_Sess_ceduser")
+        int_Usurio = Session(_Sess_ceduser)
         iteration = sheet1.Rows.Count
 
         columns = 65
@@ -194,7 +194,7 @@ Public Class rpt_invoice
             '' Despues de Recorrer el archivo actualizar los datos en la base de datos
             If ActualizacionCamposAmex() Then
                 ''''''''''''Generar Data del reporte Historico
-                If objRequest.InsertarRPTMensual(int_Usurio, 1) = 1 Then ''''''Insertar reporte mensual historico
+                If objRequest.InsertarRPTMensual(int_Usurio, Rpt_Amex.Invoice) = 1 Then ''''''Insertar reporte mensual historico
                     SalidaReporteExcel()
                 Else
                     pnl_dialogoID.Visible = True
@@ -228,7 +228,7 @@ Public Class rpt_invoice
         columna = 0
         Dim int_Usurio As Integer = 0
 
-        int_Usurio = Session("_Sess_ceduser")
+        int_Usurio = Session(_Sess_ceduser)
         iteration = sheet1.Rows.Count
 
         columns = 22
@@ -242,7 +242,7 @@ Public Class rpt_invoice
                 Datos_RptFlyrs.Clear()
             Next
             If ActualizacionCamposRptFlyrs() Then
-                If objRequest.InsertarRPTMensual(int_Usurio, 2) = 1 Then ''''''Insertar reporte mensual historico
+                If objRequest.InsertarRPTMensual(int_Usurio, Rpt_Amex.Flyrs) = 1 Then ''''''Insertar reporte mensual historico
                     SalidaReporteExcel_Flyers()
                     BorrarDatosFlyrs()
                 Else
