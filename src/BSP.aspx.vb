@@ -140,7 +140,7 @@ Public Class test
                 'create row element
                 Dim xRowElement As XmlElement
                 xRowElement = xWorksheet.CreateElement("row")
-                xRowElement.SetAttribute("r", 1.ToString())
+                xRowElement.SetAttribute("r", "1")
                 ' The row covers a single column, A to A.
                 xRowElement.SetAttribute("spans", "1:1")
                 xSheetDataElement.AppendChild(xRowElement)
@@ -209,7 +209,7 @@ Public Class test
         Dim fPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
         ' The file goes to the desktop of the account the server process runs under, not the
         ' browsing user's machine. Example: desktop path + "\" + "HelloWorld2.xlsx".
-        strdir = (Convert.ToString(fPath) + Convert.ToString("\")) & fileName
+        strdir = fPath & "\" & fileName
         Dim fPackage As System.IO.Packaging.Package = System.IO.Packaging.Package.Open(strdir, FileMode.Create, FileAccess.ReadWrite)
         Return fPackage
     End Function

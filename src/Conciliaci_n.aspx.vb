@@ -46,13 +46,11 @@ Public Class Conciliación
                 lst_week.Items.Add(wrkListItem)
                 wrkListItem = Nothing
 
-                Dim i As Integer = 1
                 For Each item As Semanas In wrkWeekList
                     ' With one argument, the week code is both the shown text and the value.
                     wrkListItem = New System.Web.UI.WebControls.ListItem(item.Cod_BSP_Semana)
                     lst_week.Items.Add(wrkListItem)
                     wrkListItem = Nothing
-                    i = i + 1
                 Next
 
             End If
@@ -77,13 +75,11 @@ Public Class Conciliación
                 lst_iata.Items.Add(wrkListItem)
                 wrkListItem = Nothing
 
-                Dim i As Integer = 1
                 For Each item As Iata In wrkIataList
                     ' The shown text is Nombre and the posted value is Id.
                     wrkListItem = New System.Web.UI.WebControls.ListItem(item.Nombre, item.Id)
                     lst_iata.Items.Add(wrkListItem)
                     wrkListItem = Nothing
-                    i = i + 1
                 Next
 
             End If

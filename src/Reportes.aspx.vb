@@ -41,15 +41,12 @@ Public Class Reportes
     ''' </summary>
     Public Sub PermisosMnu()
 
-        Dim strRolUser As String = Session(_Sess_roluser)
         Dim Pos As Integer = 0
         Dim colNvlesUser As New Microsoft.VisualBasic.Collection
         Dim colRlMnus As New Microsoft.VisualBasic.Collection
         Dim colMnusUser As New Microsoft.VisualBasic.Collection
         Dim colNumMnus As New Microsoft.VisualBasic.Collection
 
-        Dim objNumMnu As Object = Nothing
-        Dim objRlMnus As Object = Nothing
         Dim tmpNumMnu As Object = Nothing
 
         ' Session returns Object, so this relies on implicit conversion. A missing entry becomes
@@ -109,7 +106,7 @@ Public Class Reportes
             lst_aeo.DataBind()
             ' After DataBind the first item is selected, so this stores it as the default before
             ' any grid has been generated.
-            Session("lineaAerea") = lst_aeo.SelectedValue.ToString()
+            Session("lineaAerea") = lst_aeo.SelectedValue
         Catch ex As Exception
             pnl_infoError.Visible = True
             lbl_headmdal.Text = "Error - Lista Aerolínea"
@@ -150,10 +147,10 @@ Public Class Reportes
             da.SelectCommand.Parameters.AddWithValue("@fecHst", txt_rngfec_hst.Text)
             ' Each adapter has its own command, so all three parameters are added twice. Both
             ' queries must get identical values or the totals won't match the detail rows.
-            da.SelectCommand.Parameters.AddWithValue("@lineaAerea", lst_aeo.SelectedValue.ToString())
+            da.SelectCommand.Parameters.AddWithValue("@lineaAerea", lst_aeo.SelectedValue)
             dt_Totales.SelectCommand.Parameters.AddWithValue("@fecDsd", txt_rngfec_dsd.Text)
             dt_Totales.SelectCommand.Parameters.AddWithValue("@fecHst", txt_rngfec_hst.Text)
-            dt_Totales.SelectCommand.Parameters.AddWithValue("@lineaAerea", lst_aeo.SelectedValue.ToString())
+            dt_Totales.SelectCommand.Parameters.AddWithValue("@lineaAerea", lst_aeo.SelectedValue)
             Dim dt As New DataTable
             Dim dt2 As New DataTable
             ' Fill opens and closes each connection itself.
@@ -171,7 +168,7 @@ Public Class Reportes
             ' These session values are written even when the queries failed. dt may then be empty,
             ' so the exports that read DatosGrid produce headers with no rows.
             Session("DatosGrid") = dt
-            Session("lineaAerea") = lst_aeo.SelectedValue.ToString()
+            Session("lineaAerea") = lst_aeo.SelectedValue
             Session("dsdfec") = txt_rngfec_dsd.Text
             Session("hstfec") = txt_rngfec_hst.Text
         Else
@@ -283,11 +280,6 @@ Public Class Reportes
         Dim NumRows As Integer = 0
         ' Data rows start at 16, directly below the header row written at row 15.
         Dim intRowDebt As Integer = 16
-        '' Datos de cabecera.
-        Dim ValBool As Boolean = False
-        Dim nameFile As String = txt_rngfec_dsd.Text & "_hasta_" & txt_rngfec_hst.Text & ".xls"
-        nameFile = nameFile.Replace("/", "")
-        '' Fin Datos Cabecera.
 
         If txt_rngfec_dsd.Text Is Nothing Or txt_rngfec_dsd.Text = "" Or txt_rngfec_hst.Text Is Nothing Or txt_rngfec_hst.Text = "" Then
             pnl_infoError.Visible = True
@@ -402,7 +394,6 @@ Public Class Reportes
     Public Function GenerarPdf() As Byte()
         Dim nameFile As String = txt_rngfec_dsd.Text & "_hasta_" & txt_rngfec_hst.Text & ".pdf"
         nameFile = nameFile.Replace("/", "")
-        Dim ValBool As Boolean = False
         ' Letter size with 50-point margins on every side.
         Dim document As New Document(iTextSharp.text.PageSize.LETTER, 50, 50, 50, 50)
         Using ms As New MemoryStream
@@ -582,9 +573,6 @@ Public Class Reportes
     ''' </summary>
     Private Sub lnkAcepmodal_Click(sender As Object, e As EventArgs) Handles lnkAcepmodal.Click
 
-        Dim RngFech As String = Nothing
-        RngFech = txt_rngfec_dsd.Text & " - " & txt_rngfec_hst.Text
-
         dialogOverlay.Visible = False
         pnl_datos_GenerarRpt.Visible = True
         lst_aeo.Enabled = False
@@ -666,7 +654,7 @@ Public Class Reportes
 
             Dim IataID As String = Nothing
             ' Values not listed leave IataID as Nothing.
-            Select Case (lst_aeo.SelectedValue.ToString())
+            Select Case lst_aeo.SelectedValue
                 Case "RAVSA"
                     IataID = _Cons_Alias_Ravsa
                 Case "Aeropostal"

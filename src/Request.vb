@@ -51,7 +51,6 @@ Public Class Request
     'Verificacion de existencia de usuario
     Public Function Usuariosexist(ByVal int_CI As Integer, ByVal str_pass As String, ByRef str_nameUser As String) As Boolean
 
-        Dim strpass As String = Nothing
         Dim sqlcmd As New SqlCommand("SOLRENOR_ConsultaUsers")
         Dim resultbind As Boolean = False
 
@@ -290,7 +289,6 @@ Public Class Request
 
         ' Objeto que hace la llamada al store procedure
         Dim cmd As New SqlCommand("SOLRENOR_InsertRptNoBSP_Totales")
-        Dim paramError As SqlParameter = New SqlParameter()
         Dim IntError As Integer = 0
         Try
 
@@ -330,7 +328,6 @@ Public Class Request
 
         ' Objeto que hace la llamada al store procedure
         Dim cmd As New SqlCommand("AMEX_InsertarRPTMensuales")
-        Dim paramError As SqlParameter = New SqlParameter()
         Dim IntError As Integer = 0
         Try
 

@@ -24,19 +24,17 @@ Public Class config_users_insert
             If LstRoles.Count > 0 Then
                 lst_Rol.Items.Clear()
                 ' Value 0 marks the prompt entry; btnSave_Click rejects it as no role chosen.
-                ListadoRoles = New ListItem("<-----Seleccione----->", CStr(0))
+                ListadoRoles = New ListItem("<-----Seleccione----->", "0")
                 lst_Rol.Items.Add(ListadoRoles)
                 ListadoRoles = Nothing
-                Dim cont As Integer = 1
                 For Each obj As Rol In LstRoles
                     ListadoRoles = New ListItem(CStr(obj.Nombre), CStr(obj.Id))
                     lst_Rol.Items.Add(ListadoRoles)
                     ListadoRoles = Nothing
-                    cont = cont + 1
                 Next
             End If
         Else
-            ListadoRoles = New ListItem("<-----Seleccione----->", CStr(0))
+            ListadoRoles = New ListItem("<-----Seleccione----->", "0")
             lst_Rol.Items.Add(ListadoRoles)
         End If
     End Sub

@@ -15,7 +15,6 @@ Public Class ctrMnuComun
     ''' </summary>
     Public Sub PermisosMnu()
 
-        Dim _var_role As String = CStr(Session(_Sess_roluser))
         Dim _uid As Integer = 0
         Dim NVarDs As New Collection
         Dim _col_Niveles As New Collection
@@ -23,8 +22,6 @@ Public Class ctrMnuComun
         Dim _col_Permisos As New Collection
 
         Dim NId As Object = Nothing
-        Dim NDesc As Object = Nothing
-        Dim MDS As Object = Nothing
 
         ' A missing session value converts to 0, so the lookup runs for user 0.
         _uid = CInt(Session(_Sess_ceduser))

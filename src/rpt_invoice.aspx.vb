@@ -53,7 +53,7 @@ Public Class rpt_invoice
 
                 For Each archivo_bsp In files
 
-                    partes = Split(archivo_bsp.ToString, "\")
+                    partes = Split(archivo_bsp, "\")
                     nombre_Archivo = Path.GetFileName(archivo_bsp)
                 Next
 
@@ -67,11 +67,9 @@ Public Class rpt_invoice
 
     Public Sub CargarTipoReporte()
         'capturemos en nuestro caso los datos de la base 
-        Dim data As String
-        data = _str_Conexion
         Dim str_sql As String
         str_sql = "select id,str_nombreRpt from dbo.SOLRENOR_RptAmex"
-        Dim da As New SqlClient.SqlDataAdapter(str_sql, data)
+        Dim da As New SqlClient.SqlDataAdapter(str_sql, _str_Conexion)
         Dim tabla As New DataTable
         Try
             da.Fill(tabla)
@@ -90,11 +88,8 @@ Public Class rpt_invoice
     Public Sub LogFile(ByVal str_TxtErrorlog As String)
 
         Dim nombreArchivo As String
-        Dim archivo As String = Nothing
         Dim objStream As System.IO.Stream = Nothing
         Dim objWriter As System.IO.StreamWriter = Nothing
-        Dim RutaArchivo As String = Nothing
-        Dim NombreArchivo1 As String = Nothing
 
         Try
 
@@ -167,10 +162,9 @@ Public Class rpt_invoice
         Dim iteration As Integer = 0
         Dim columns As Integer = 0
         Dim str_Nombre As Object
-        Dim str_rutaArch As String = str_ruta
         Dim fila As Integer
         Dim columna As Integer
-        Dim libro As New XLWorkbook(str_rutaArch)
+        Dim libro As New XLWorkbook(str_ruta)
         Dim sheet1 = libro.Worksheet(1)
         str_Nombre = Nothing
         fila = 0
@@ -218,10 +212,9 @@ Public Class rpt_invoice
         Dim iteration As Integer = 0
         Dim columns As Integer = 0
         Dim str_Nombre As Object
-        Dim str_rutaArch As String = str_ruta
         Dim fila As Integer
         Dim columna As Integer
-        Dim libro As New XLWorkbook(str_rutaArch)
+        Dim libro As New XLWorkbook(str_ruta)
         Dim sheet1 = libro.Worksheet(1)
         str_Nombre = Nothing
         fila = 0
@@ -479,7 +472,7 @@ Public Class rpt_invoice
         Else
             Dim digi() As String = Split(Datos_BSP(48), "@")
 
-            If UBound(digi) >= 1 AndAlso digi(1).ToString = "AGENCIA.EXAMPLE" Then
+            If UBound(digi) >= 1 AndAlso digi(1) = "AGENCIA.EXAMPLE" Then
                 dato = DBNull.Value
             Else
                 dato = Datos_BSP(48).ToString
