@@ -225,8 +225,8 @@ Public Class test
                 ' CreatePart throws if the URI already exists in the package, so each case can run
                 ' only once per package.
                 Dim partUri As Uri = PackUriHelper.CreatePartUri(New Uri("xl/workbook.xml", UriKind.Relative))
-                Dim ppStyle As System.IO.Packaging.PackagePart = fPackage.CreatePart(partUri, contentType)
-                Dim stream As Stream = ppStyle.GetStream(FileMode.Create, FileAccess.Write)
+                Dim ppWorkbook As System.IO.Packaging.PackagePart = fPackage.CreatePart(partUri, contentType)
+                Dim stream As Stream = ppWorkbook.GetStream(FileMode.Create, FileAccess.Write)
                 xDoc.Save(stream)
 
                 ' Package-level relationship marking the workbook as the main document. Its "rId1"
@@ -245,11 +245,11 @@ Public Class test
                 xDoc.Save(stream)
 
                 Dim partUri As Uri = PackUriHelper.CreatePartUri(New Uri("xl/workbook.xml", UriKind.Relative))
-                Dim ppStyle As System.IO.Packaging.PackagePart = fPackage.GetPart(partUri)
+                Dim ppWorkbook As System.IO.Packaging.PackagePart = fPackage.GetPart(partUri)
 
                 ' This id must equal the r:id on the sheet element in the workbook XML, or the
                 ' sheet cannot be resolved.
-                ppStyle.CreateRelationship(partSheetUri, TargetMode.Internal, relationshipType, "rId1")
+                ppWorkbook.CreateRelationship(partSheetUri, TargetMode.Internal, relationshipType, "rId1")
             Case "sharedstrings"
                 Dim contentType As String = "application/vnd.openxmlformats-officedocument.spreadsheetml.sharedStrings+xml"
                 Dim relationshipType As String = "http://schemas.openxmlformats.org/officeDocument/2006/relationships/sharedStrings"
@@ -261,11 +261,11 @@ Public Class test
                 xDoc.Save(streamShared)
 
                 Dim partUri As Uri = PackUriHelper.CreatePartUri(New Uri("xl/workbook.xml", UriKind.Relative))
-                Dim ppStyle As System.IO.Packaging.PackagePart = fPackage.GetPart(partUri)
+                Dim ppWorkbook As System.IO.Packaging.PackagePart = fPackage.GetPart(partUri)
 
                 ' "rId2" keeps this id distinct from the worksheet's "rId1" within the workbook's
                 ' relationship set.
-                ppStyle.CreateRelationship(partSharedStrings, TargetMode.Internal, relationshipType, "rId2")
+                ppWorkbook.CreateRelationship(partSharedStrings, TargetMode.Internal, relationshipType, "rId2")
         End Select
 
     End Sub

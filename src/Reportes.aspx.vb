@@ -41,7 +41,7 @@ Public Class Reportes
     ''' </summary>
     Public Sub PermisosMnu()
 
-        Dim Pos As Integer = 0
+        Dim intCedula As Integer = 0
         Dim colNvlesUser As New Microsoft.VisualBasic.Collection
         Dim colRlMnus As New Microsoft.VisualBasic.Collection
         Dim colMnusUser As New Microsoft.VisualBasic.Collection
@@ -51,10 +51,10 @@ Public Class Reportes
 
         ' Session returns Object, so this relies on implicit conversion. A missing entry becomes
         ' 0, and non-numeric text throws InvalidCastException.
-        Pos = Session(_Sess_ceduser)
+        intCedula = Session(_Sess_ceduser)
         ' Only colNumMnus is read afterwards, and the loop expects this call to have put menu
         ' codes into it.
-        colNvlesUser = objRequest.ListarNivelesxUsuario(Pos, colRlMnus, colMnusUser, colNumMnus)
+        colNvlesUser = objRequest.ListarNivelesxUsuario(intCedula, colRlMnus, colMnusUser, colNumMnus)
 
         For Each tmpNumMnu In colNumMnus
             ' Codes other than the two listed are ignored.
@@ -140,7 +140,7 @@ Public Class Reportes
                                          "BETWEEN @fecDsd AND @fecHst" & strSelectAeo & " GROUP BY AC.Desc_LA"
 
             Dim da As New SqlDataAdapter(strConsultasel, _str_Conexion)
-            Dim dt_Totales As New SqlDataAdapter(strTotales, _str_Conexion)
+            Dim da_Totales As New SqlDataAdapter(strTotales, _str_Conexion)
             ' The dates are sent as text and SQL Server converts them when comparing with
             ' Fecha_Emision, so their format must be one the server can read.
             da.SelectCommand.Parameters.AddWithValue("@fecDsd", txt_rngfec_dsd.Text)
@@ -148,15 +148,15 @@ Public Class Reportes
             ' Each adapter has its own command, so all three parameters are added twice. Both
             ' queries must get identical values or the totals won't match the detail rows.
             da.SelectCommand.Parameters.AddWithValue("@lineaAerea", lst_aeo.SelectedValue)
-            dt_Totales.SelectCommand.Parameters.AddWithValue("@fecDsd", txt_rngfec_dsd.Text)
-            dt_Totales.SelectCommand.Parameters.AddWithValue("@fecHst", txt_rngfec_hst.Text)
-            dt_Totales.SelectCommand.Parameters.AddWithValue("@lineaAerea", lst_aeo.SelectedValue)
+            da_Totales.SelectCommand.Parameters.AddWithValue("@fecDsd", txt_rngfec_dsd.Text)
+            da_Totales.SelectCommand.Parameters.AddWithValue("@fecHst", txt_rngfec_hst.Text)
+            da_Totales.SelectCommand.Parameters.AddWithValue("@lineaAerea", lst_aeo.SelectedValue)
             Dim dt As New DataTable
             Dim dt2 As New DataTable
             ' Fill opens and closes each connection itself.
             Try
                 da.Fill(dt)
-                dt_Totales.Fill(dt2)
+                da_Totales.Fill(dt2)
                 GrdVw_AeoNoBsp.DataSource = dt
                 GrdVw_Totales.DataSource = dt2
                 GrdVw_AeoNoBsp.DataBind()
@@ -611,10 +611,10 @@ Public Class Reportes
         lbl_errorId.Dispose()
         dialogOverlay.Visible = False
     End Sub
-    Public Sub InsertarRptNoBSP(ByVal strfecPrdo As String, ByVal strAerolinea As String, ByVal intDscnto As Decimal, ByVal strObvns As String, ByVal strUser As String, ByVal fesDsd As DateTime, ByVal fecHst As DateTime)
+    Public Sub InsertarRptNoBSP(ByVal strfecPrdo As String, ByVal strAerolinea As String, ByVal intDscnto As Decimal, ByVal strObvns As String, ByVal strUser As String, ByVal fecDsd As DateTime, ByVal fecHst As DateTime)
         Dim Mnsaj As Integer = 0
         Try
-            Mnsaj = objRequest.InsertarRptNoBSP(strfecPrdo, strAerolinea, intDscnto, strObvns, strUser, 0, fesDsd, fecHst)
+            Mnsaj = objRequest.InsertarRptNoBSP(strfecPrdo, strAerolinea, intDscnto, strObvns, strUser, 0, fecDsd, fecHst)
             If Mnsaj <> 0 Then Throw New Exception("intError = " & Mnsaj)
         Catch ex As Exception
             pnl_infoError.Visible = False
@@ -724,9 +724,9 @@ Public Class Reportes
     ''' <summary>
     ''' Clears the body and headers already buffered so the client receives only the PDF bytes.
     ''' </summary>
-    Private Sub ShowPdf(ByVal strS As Byte())
+    Private Sub ShowPdf(ByVal bytesPdf As Byte())
         ' GenerarPdf gives Nothing after showing its error dialog: the page shows it.
-        If strS Is Nothing Then Exit Sub
+        If bytesPdf Is Nothing Then Exit Sub
         '' clear all content output in Buffer.'
         Response.ClearContent()
         ''Clear all headers output in Buffer.'
@@ -736,7 +736,7 @@ Public Class Reportes
         Response.ContentType = "application/pdf"
         Response.AddHeader("Content-Disposition", "attachment; filename=""" & Date.Now.ToString("yyyyMMdd_HHmmss") & ".pdf""")
         ' Write binary output stream to browser Ity FileName.'
-        Response.BinaryWrite(strS)
+        Response.BinaryWrite(bytesPdf)
         Response.End()
         Response.Flush()
         Response.Clear()

@@ -6,14 +6,14 @@ Public Class Request
 
     ' Get Roles Existing by User 
 
-    Public Function ListarNivelesxUsuario(ByVal str_cedula As Integer, ByRef objCollection_OpcMnu As Collection, ByRef objCollection_Nivel As Collection, ByRef objCollection_SubNivel As Collection) As Collection
+    Public Function ListarNivelesxUsuario(ByVal int_cedula As Integer, ByRef objCollection_OpcMnu As Collection, ByRef objCollection_Nivel As Collection, ByRef objCollection_SubNivel As Collection) As Collection
 
         Dim listaCollection As New Collection() 'list para valores de rol
         Dim cmd As New SqlCommand("SOLRENOR_ListarNivelxUsuario")
         Dim dr As SqlDataReader = Nothing
 
         Try
-            cmd.Parameters.AddWithValue("int_Cedula", str_cedula)
+            cmd.Parameters.AddWithValue("int_Cedula", int_cedula)
             cmd.CommandType = CommandType.StoredProcedure
             cmd.Connection = New SqlConnection(_str_Conexion)
             cmd.Connection.Open()

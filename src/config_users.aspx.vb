@@ -10,22 +10,22 @@ Public Class config_users
     End Sub
 
     Sub llenarGrid()
-        Dim sqlConn As New SqlCommand("SOLRENOR_ConsultaUsers")
+        Dim sqlCmd As New SqlCommand("SOLRENOR_ConsultaUsers")
         Try
-            sqlConn.CommandType = CommandType.StoredProcedure
-            sqlConn.Connection = New SqlConnection(_str_Conexion)
-            sqlConn.Connection.Open()
+            sqlCmd.CommandType = CommandType.StoredProcedure
+            sqlCmd.Connection = New SqlConnection(_str_Conexion)
+            sqlCmd.Connection.Open()
             ' Shown when the procedure returns no rows.
             GridView1.EmptyDataText = "No hay Registros"
             ' The reader needs the open connection, so DataBind must finish before Finally closes
             ' it.
-            GridView1.DataSource = sqlConn.ExecuteReader()
+            GridView1.DataSource = sqlCmd.ExecuteReader()
             GridView1.DataBind()
         Catch ex As Exception
-            sqlConn.Connection.Close()
+            sqlCmd.Connection.Close()
             Exit Sub
         Finally
-            sqlConn.Connection.Close()
+            sqlCmd.Connection.Close()
         End Try
 
     End Sub

@@ -161,25 +161,25 @@ Public Class rpt_invoice
     Public Sub Leer_Detalles(ByVal str_ruta As String)
         Dim iteration As Integer = 0
         Dim columns As Integer = 0
-        Dim str_Nombre As Object
+        Dim valorCelda As Object
         Dim fila As Integer
         Dim columna As Integer
         Dim libro As New XLWorkbook(str_ruta)
         Dim sheet1 = libro.Worksheet(1)
-        str_Nombre = Nothing
+        valorCelda = Nothing
         fila = 0
         columna = 0
-        Dim int_Usurio As Integer = 0
+        Dim int_Usuario As Integer = 0
 
-        int_Usurio = Session(_Sess_ceduser)
+        int_Usuario = Session(_Sess_ceduser)
         iteration = sheet1.Rows.Count
 
         columns = 65
         If iteration >= 1 Then
             For fila = 1 To iteration
                 For columna = 1 To columns
-                    str_Nombre = sheet1.Cell(fila, columna).Value
-                    Datos_BSP.Add(str_Nombre)
+                    valorCelda = sheet1.Cell(fila, columna).Value
+                    Datos_BSP.Add(valorCelda)
                 Next
                 Guardar_DataRptInvoice()
                 Datos_BSP.Clear()
@@ -188,7 +188,7 @@ Public Class rpt_invoice
             '' Despues de Recorrer el archivo actualizar los datos en la base de datos
             If ActualizacionCamposAmex() Then
                 ''''''''''''Generar Data del reporte Historico
-                If objRequest.InsertarRPTMensual(int_Usurio, Rpt_Amex.Invoice) = 1 Then ''''''Insertar reporte mensual historico
+                If objRequest.InsertarRPTMensual(int_Usuario, Rpt_Amex.Invoice) = 1 Then ''''''Insertar reporte mensual historico
                     SalidaReporteExcel()
                 Else
                     pnl_dialogoID.Visible = True
@@ -211,31 +211,31 @@ Public Class rpt_invoice
     Public Sub Leer_DetallesRptFlyrs(ByVal str_ruta As String)
         Dim iteration As Integer = 0
         Dim columns As Integer = 0
-        Dim str_Nombre As Object
+        Dim valorCelda As Object
         Dim fila As Integer
         Dim columna As Integer
         Dim libro As New XLWorkbook(str_ruta)
         Dim sheet1 = libro.Worksheet(1)
-        str_Nombre = Nothing
+        valorCelda = Nothing
         fila = 0
         columna = 0
-        Dim int_Usurio As Integer = 0
+        Dim int_Usuario As Integer = 0
 
-        int_Usurio = Session(_Sess_ceduser)
+        int_Usuario = Session(_Sess_ceduser)
         iteration = sheet1.Rows.Count
 
         columns = 22
         If iteration >= 1 Then
             For fila = 1 To iteration
                 For columna = 1 To columns
-                    str_Nombre = sheet1.Cell(fila, columna).Value
-                    Datos_RptFlyrs.Add(str_Nombre)
+                    valorCelda = sheet1.Cell(fila, columna).Value
+                    Datos_RptFlyrs.Add(valorCelda)
                 Next
                 Guardar_DataRptFlyers()
                 Datos_RptFlyrs.Clear()
             Next
             If ActualizacionCamposRptFlyrs() Then
-                If objRequest.InsertarRPTMensual(int_Usurio, Rpt_Amex.Flyrs) = 1 Then ''''''Insertar reporte mensual historico
+                If objRequest.InsertarRPTMensual(int_Usuario, Rpt_Amex.Flyrs) = 1 Then ''''''Insertar reporte mensual historico
                     SalidaReporteExcel_Flyers()
                     BorrarDatosFlyrs()
                 Else
