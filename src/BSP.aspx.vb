@@ -19,9 +19,7 @@ Public Class test
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 #Disable Warning BC42105 ' La función no devuelve un valor en todas las vías de acceso de código
-#Disable Warning BC42105 ' La función no devuelve un valor en todas las vías de acceso de código
         If True Then
-#Enable Warning BC42105 ' La función no devuelve un valor en todas las vías de acceso de código
 #Enable Warning BC42105 ' La función no devuelve un valor en todas las vías de acceso de código
             'usign Open xml
 

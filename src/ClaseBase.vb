@@ -51,16 +51,15 @@ Public Class Rol
     Public Property bit_Activo As Boolean
     ''' <summary>
     ''' DateTime parameters defaulting to Nothing arrive as DateTime.MinValue, and Booleans arrive
-    ''' as False. The constructor writes the auto-property backing fields directly, which has the
-    ''' same effect as the setters.
+    ''' as False.
     ''' </summary>
     Public Sub New(Id As Integer, Optional nombre As Object = Nothing, Optional dt_FechaNew As DateTime = Nothing, Optional dt_Update As DateTime = Nothing, Optional bit_borrado As Boolean = Nothing, Optional bit_Activo As Boolean = Nothing)
         Me.Id = Id
         Me.Nombre = nombre
-        Me._dt_FechaNew = dt_FechaNew
-        Me._dt_Update = dt_Update
-        Me._bit_borrado = bit_borrado
-        Me._bit_Activo = bit_Activo
+        Me.dt_FechaNew = dt_FechaNew
+        Me.dt_Update = dt_Update
+        Me.bit_borrado = bit_borrado
+        Me.bit_Activo = bit_Activo
     End Sub
 End Class
 Public Class User
@@ -84,14 +83,14 @@ Public Class User
     Public Sub New(Id As Integer, Optional Nombre As String = Nothing, Optional str_nombre As String = Nothing, Optional str_correo As String = Nothing, Optional id_rol As Integer = Nothing, Optional str_rol As String = Nothing, Optional dt_fecha As DateTime = Nothing, Optional bit_borrado As Boolean = Nothing, Optional bit_activo As Boolean = Nothing, Optional int_cedula As Integer = Nothing)
         Me.Id = Id
         Me.Nombre = Nombre
-        Me._str_nombre = str_nombre
-        Me._str_correo = str_correo
-        Me._int_rol = id_rol
-        Me._str_rol = str_rol
-        Me._dt_fecha = dt_fecha
-        Me._bit_borrado = bit_borrado
-        Me._bit_activo = bit_activo
-        Me._int_cedula = int_cedula
+        Me.str_nombre = str_nombre
+        Me.str_correo = str_correo
+        Me.int_rol = id_rol
+        Me.str_rol = str_rol
+        Me.dt_fecha = dt_fecha
+        Me.bit_borrado = bit_borrado
+        Me.bit_activo = bit_activo
+        Me.int_cedula = int_cedula
     End Sub
 
 End Class

@@ -355,7 +355,7 @@ Public Class Reportes
                     wb.SaveAs(Lexcel)
                     Lexcel.WriteTo(Response.OutputStream)
                 End Using
-                Response.[End]()
+                Response.End()
             Catch ex As Exception
                 dialogOverlay.Visible = True
                 lbl_headmdal.Text = "Error en la Vista Previa Del Archivo"
@@ -698,7 +698,7 @@ Public Class Reportes
         Response.ContentType = "Application/pdf"
         Response.WriteFile(File_path)
         Response.Flush()
-        Response.[End]()
+        Response.End()
     End Sub
 
     Private Function CreatePDF2() As Byte()

@@ -16,7 +16,7 @@ Public Class config_users_insert
         CargaRol()
     End Sub
     Sub CargaRol()
-        Dim LstRoles As List(Of [Rol]) = Nothing
+        Dim LstRoles As List(Of Rol) = Nothing
         Dim ListadoRoles As ListItem = Nothing
 
         LstRoles = objRequest.RolList
