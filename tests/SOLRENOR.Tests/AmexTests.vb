@@ -118,18 +118,20 @@ Public Class AmexTests
         Assert.Equal("text/html", r.Content.Headers.ContentType.MediaType)
         Assert.StartsWith("Error - ", b.Texto("lbl_contentmodalID"))
 
+        b.Abrir("rpt_invoice.aspx")
+        r = b.EnviarArchivo("btn_rptguardarID", "FileUp_RptInvcId", "FlyersLargo.xlsx", Libro(FilaFlyers("qwe456", largo)),
+                            New Dictionary(Of String, String) From {{"lst_tipoRptId", "Reporte Flyers"}})
+        Assert.Equal("text/html", r.Content.Headers.ContentType.MediaType)
+        Assert.StartsWith("Error - ", b.Texto("lbl_contentmodalID"))
+
+        ' The download comes last: here a failing upload right after one that ended with Response.End
+        ' has been seen to end in Mono's own 500 ("Unable to reset abort").
         ' The next Invoice holds only its own rows, not those of the stopped one.
         b.Abrir("rpt_invoice.aspx")
         Dim hoja = Leer(b.EnviarArchivo("btn_rptguardarID", "FileUp_RptInvcId", "Invoice3.xlsx", Libro(FilaInvoice("GOMEZ/ANA", "CCC333")),
                                         New Dictionary(Of String, String) From {{"lst_tipoRptId", "Reporte Invoice"}}))
         Assert.Equal("GOMEZ/ANA", hoja.Cell("L2").GetString())
         Assert.True(hoja.Cell("A3").IsEmpty())
-
-        b.Abrir("rpt_invoice.aspx")
-        r = b.EnviarArchivo("btn_rptguardarID", "FileUp_RptInvcId", "FlyersLargo.xlsx", Libro(FilaFlyers("qwe456", largo)),
-                            New Dictionary(Of String, String) From {{"lst_tipoRptId", "Reporte Flyers"}})
-        Assert.Equal("text/html", r.Content.Headers.ContentType.MediaType)
-        Assert.StartsWith("Error - ", b.Texto("lbl_contentmodalID"))
     End Sub
 
     <Fact>
