@@ -39,7 +39,6 @@ Public Class rpt_invoice
     Public Sub CargarArchivos()
         Dim Col_Archivos As ReadOnlyCollection(Of String) = Nothing
         Dim files As ReadOnlyCollection(Of String) = Nothing
-        Dim partes As String() = Nothing
         Dim nombre_Archivo As String = Nothing
         Dim fechArchivo As String = Nothing
 
@@ -53,7 +52,6 @@ Public Class rpt_invoice
 
                 For Each archivo_bsp In files
 
-                    partes = Split(archivo_bsp, "\")
                     nombre_Archivo = Path.GetFileName(archivo_bsp)
                 Next
 
